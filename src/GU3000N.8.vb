@@ -1,0 +1,160 @@
+Imports System.Drawing.Text
+
+Partial Class GU3000N
+
+    'Bitmapテキスト作成 1色
+    Public Function TextToBitmap(
+        ByVal text As String, ByVal font As Font,
+        ByVal fontVertical As Boolean, ByVal imgwidth As Integer, ByVal imgheight As Integer, ByVal invertf As Boolean) _
+    As Bitmap
+        ' The caller owns the returned bitmap.
+        Dim img As New Bitmap(imgwidth, imgheight)
+        Dim fgcolorbrush As Brush
+        Dim grp As Graphics = Graphics.FromImage(img)
+        Dim sf As New StringFormat
+        Dim d As Integer
+
+        Dim LayoutSize As Integer = &H10000
+
+        If invertf = True Then
+            grp.Clear(Color.LightGreen)
+            fgcolorbrush = Brushes.Black
+        Else
+            grp.Clear(Color.Black)
+            fgcolorbrush = Brushes.LightGreen
+        End If
+        ' Single-bit rendering without antialiasing keeps every pixel either foreground or
+        ' background colour.
+        grp.TextRenderingHint = TextRenderingHint.SingleBitPerPixelGridFit
+
+        If fontVertical = True Then
+            sf.FormatFlags = StringFormatFlags.DirectionVertical Or StringFormatFlags.MeasureTrailingSpaces
+            grp.RotateTransform(270!)
+
+            'テキスト描画。文字実寸より狭い幅を指定することで文字の半分以降が切れて描画されるため "文字の実寸" 取得に使用
+            d = grp.MeasureString(text, font, LayoutSize, sf).Width
+            ' Under the 270-degree rotation, x runs vertically, so this negative x centres the
+            ' text on moduleDotY, 2 dots lower.
+            grp.DrawString(text, font, fgcolorbrush,
+                          -1 * (CommonModule.GU.moduleDotY / 2) - d / 2 - 2, 0, sf) '2px空け
+        Else
+            sf.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
+            d = grp.MeasureString(text, font, LayoutSize, sf).Height
+            ' This centres the text height in moduleDotY, 2 dots lower. For example, moduleDotY=32
+            ' and d=20 give y=8.
+            grp.DrawString(text, font, fgcolorbrush,
+                          0, (CommonModule.GU.moduleDotY - d) / 2 + 2, sf) '2px空け
+        End If
+
+        TextToBitmap = img
+        grp.Dispose()
+    End Function
+
+    Public Function TextToBitmapFrame(
+        ByVal text As String, ByVal font As Font, ByVal fontVertical As Boolean, ByVal invertf As Boolean) _
+   As Bitmap
+        Dim b As Bitmap = TextToBitmap(text, font, fontVertical, CommonModule.GU.moduleDotX, CommonModule.GU.moduleDotY, invertf)
+
+        Return b
+    End Function
+
+    '横32ドットで割り切れる最小幅の画像を生成する
+    Public Function TextToBitmap32fit(
+        ByVal text As String, ByVal font As Font, ByVal fontVertical As Boolean, ByVal invertf As Boolean) _
+   As Bitmap
+        '適当な大きさのBitmap作る（これでは文字列の幅はわからないため）
+        Dim img As New Bitmap(1, 1)
+        Dim grp As Graphics = Graphics.FromImage(img)
+
+        Dim sf As New StringFormat
+        Dim w As Integer
+        Dim h As Integer
+        Dim b As Bitmap
+
+        Dim LayoutSize As Integer = &H10000  'GDIのキャンバスの上限 65536？ 透かし文字列の幅取得には大きめの値でないと文字長がおかしな値となる
+
+        If fontVertical = True Then
+            sf.FormatFlags = StringFormatFlags.DirectionVertical Or StringFormatFlags.MeasureTrailingSpaces
+            grp.RotateTransform(270!)
+            w = grp.MeasureString(text, font, LayoutSize, sf).Width
+            h = grp.MeasureString(text, font, LayoutSize, sf).Height
+        Else
+            sf.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
+            w = grp.MeasureString(text, font, LayoutSize, sf).Height
+            h = grp.MeasureString(text, font, LayoutSize, sf).Width
+        End If
+        ' The width rounds h up to a multiple of 32. For example, h=40 gives 64, h=32 gives 32 and
+        ' h=0 gives 32.
+        b = TextToBitmap(text, font, fontVertical, 32 * ((h - 1) \ 32 + 1), CommonModule.GU.moduleDotY, invertf)
+        img.Dispose()
+        grp.Dispose()
+
+        Return b
+    End Function
+
+End Class
+
+Public Class icfDataClass
+    Public version As String             'ファイルフォーマットバージョン
+    Public dannum As Integer             '段数
+    Public linef() As Boolean            '行存在フラグ（スチップオフがあればTrue）
+    Public pagenum As Integer            'ページ数
+    Public pagetext() As String
+    Public pagefont() As String
+    Public pagefontvertical() As Boolean
+    Public pagebmpfile() As String
+    Public pageaction() As String
+    Public linestep() As Integer         '1段が持つページ数（ステップ)
+    Public steptext() As String
+    Public stepfont() As String
+    Public stepfontvertical() As String
+    Public stepbmpfile() As String
+    Public stepaction() As String
+
+    ''' <summary>
+    ''' This leaves every array Nothing.
+    ''' </summary>
+    Public Sub New()
+    End Sub
+
+    ''' <summary>
+    ''' sNum needs at least dNum entries, each being one line's step count.
+    ''' </summary>
+    Public Sub New(dNum As Integer, pNum As Integer, sNum() As Integer)
+        Dim i, a, b, mpageNum As Integer
+        dannum = dNum
+        ReDim linef(dannum - 1)
+        mpageNum = 0
+        For i = 0 To dNum - 1
+            mpageNum = mpageNum + sNum(i)
+        Next i
+        a = 0
+        b = 0
+        For i = 0 To dNum - 1
+            If sNum(i) = 0 Then
+                a = a + 1
+                linef(i) = False
+            Else
+                b = b + 1           'b:有効な行数
+                linef(i) = True
+            End If
+        Next i
+        pagenum = pNum
+        ' There is one page slot per page for each line that has no steps. If a or pNum is zero,
+        ' these arrays are empty.
+        ReDim pagetext(a * pagenum - 1)
+        ReDim pagefont(a * pagenum - 1)
+        ReDim pagefontvertical(a * pagenum - 1)
+        ReDim pagebmpfile(a * pagenum - 1)
+        ReDim pageaction(pagenum - 1)
+
+        ReDim linestep(b - 1)
+        ' The step arrays hold every line's steps in one list. For example, sNum={2,0,3} gives 5
+        ' step slots, with a=1 and b=2.
+        ReDim steptext(mpageNum - 1)
+        ReDim stepfont(mpageNum - 1)
+        ReDim stepfontvertical(mpageNum - 1)
+        ReDim stepbmpfile(mpageNum - 1)
+        ReDim stepaction(mpageNum - 1)
+    End Sub
+End Class
