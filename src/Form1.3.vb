@@ -187,15 +187,16 @@ Partial Public Class Form1
         'アプリケーションのパスを取得
         appDir = My.Application.Info.DirectoryPath
         ' The drive of Common Program Files plus "\zaltevan", e.g. "C:\Program Files\Common Files"
-        ' gives "C:\zaltevan". This expects that path to start with a drive letter.
-        icfDir = Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles).Substring(0, 2) + "\zaltevan"
+        ' gives "C:\zaltevan". Where that path is empty, as on a system without drive letters, it
+        ' gives "\zaltevan".
+        icfDir = Mid(Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles), 1, 2) + "\zaltevan"
         Directory.CreateDirectory(icfDir)
         ' A specific culture falls back to its parent, so "ja-JP" gives "C:\zaltevan\ja"; each language
         ' keeps its own working folders.
         If My.Application.UICulture.IsNeutralCulture Then
-            homeDir = Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles).Substring(0, 2) + "\zaltevan\" + My.Application.UICulture.Name
+            homeDir = Mid(Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles), 1, 2) + "\zaltevan\" + My.Application.UICulture.Name
         Else
-            homeDir = Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles).Substring(0, 2) + "\zaltevan\" + My.Application.UICulture.Parent.Name
+            homeDir = Mid(Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles), 1, 2) + "\zaltevan\" + My.Application.UICulture.Parent.Name
         End If
 
         Directory.CreateDirectory(homeDir)

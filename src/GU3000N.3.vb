@@ -1,9 +1,8 @@
-#Region "Imports"
+﻿#Region "Imports"
 
 Imports System.IO
 #End Region
 Partial Friend Class GU3000N
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 #Region "getFontbmp"
 
 
@@ -46,6 +45,12 @@ Partial Friend Class GU3000N
             d(10 + i) = bmpFrombuf(bmpFrombufAddress + i)
         Next
         ifOut(d)
+    End Sub
+    'コンパイル済みコードをFROMの先頭（画像領域の下）に書き込む
+    Public Sub rewiteOnly()
+        Dim m(codeLen - 1) As Byte
+        binaryCode(m)
+        printBmpFrom(0, codeLen, m)
     End Sub
     Public Sub reverseMode(ByRef sw As Integer)
         Dim d(2) As Byte

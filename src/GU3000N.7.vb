@@ -352,6 +352,62 @@ Partial Friend Class GU3000N
         Loop
 
     End Sub
+    ''' <summary>
+    ''' Joins a Print of constants (50 23, a 2-byte little-endian count, the bytes) that directly
+    ''' follows another into one, unless a label sits on the second, where a jump lands.
+    ''' </summary>
+    Private Sub optimize_print(ByRef codegena As Integer, ByRef codegenk As Integer)
+        optimize_join("50 23 ", codegena, codegenk)
+    End Sub
+    ''' <summary>
+    ''' The same join for Print of variables (50 52).
+    ''' </summary>
+    Private Sub optimize_print2(ByRef codegena As Integer, ByRef codegenk As Integer)
+        optimize_join("50 52 ", codegena, codegenk)
+    End Sub
+    Private Sub optimize_join(ByVal opcode As String, ByRef codegena As Integer, ByRef codegenk As Integer)
+        Dim ix As Integer
+        Dim nx As Integer
+        Dim n1, n2 As Integer
+        Dim l As Short
+        Dim onLabel As Boolean
+        ix = 1
+        Do
+            ix = InStr(ix, mcode, opcode)
+            If ix <= 0 Then Exit Do
+            ' Only a match at the start of a byte token is an instruction.
+            If (ix - 1) Mod 3 <> 0 Then
+                ix = ix + 1
+                Continue Do
+            End If
+            n1 = Val("&h" & Mid(mcode, ix + 9, 2) & Mid(mcode, ix + 6, 2))
+            ' nx is the character position just past this Print's data.
+            nx = ix + 12 + n1 * 3
+            If Mid(mcode, nx, 6) = opcode Then
+                n2 = Val("&h" & Mid(mcode, nx + 9, 2) & Mid(mcode, nx + 6, 2))
+                onLabel = False
+                For l = 0 To 4095
+                    If ListLabelH(l) <> "" AndAlso ListLabelA(l) <> "" AndAlso Val("&h" & ListLabelA(l)) = (nx - 1) \ 3 Then onLabel = True
+                Next
+                If Not onLabel And n1 + n2 <= &H7FFF Then
+                    ' The second header (4 bytes, 12 characters) goes and the first count grows.
+                    mcode = Left(mcode, ix + 5) & Right("00" & Hex((n1 + n2) Mod &H100), 2) & " " & Right("00" & Hex((n1 + n2) \ &H100), 2) & " " & Mid(mcode, ix + 12, n1 * 3) & Mid(mcode, nx + 12)
+                    If codegena > nx - 1 Then codegena = codegena - 12
+                    If codegenk > nx - 1 Then codegenk = codegenk - 12
+                    For l = 0 To 4095
+                        If ListLabelH(l) <> "" AndAlso ListLabelA(l) <> "" Then
+                            If Val("&h" & ListLabelA(l)) > (nx - 1) \ 3 Then
+                                ListLabelA(l) = Right("0000" & Hex(Val("&h" & ListLabelA(l)) - 4), 4)
+                            End If
+                        End If
+                    Next
+                    ' The joined Print may take the next one too.
+                    Continue Do
+                End If
+            End If
+            ix = nx
+        Loop
+    End Sub
     Private Sub qoptimize_if(ByRef codegena As Integer, ByRef codegenk As Integer)
         Dim ix As Integer
         Dim iy, l As Short

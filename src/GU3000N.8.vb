@@ -92,6 +92,66 @@ Partial Class GU3000N
         Return b
     End Function
 
+
+    'BMPファイルをモジュールサイズの枠に描いたBitmapを作成する
+    Public Function BmpFileToBitmapFrame(ByVal file As String, ByVal invertf As Boolean) As Bitmap
+        Return BmpFileToBitmap(file, False, invertf)
+    End Function
+
+    '横32ドットで割り切れる最小幅のBMPファイル画像を生成する
+    Public Function BmpFileToBitmap32fit(ByVal file As String, ByVal invertf As Boolean) As Bitmap
+        Return BmpFileToBitmap(file, True, invertf)
+    End Function
+
+    ''' <summary>
+    ''' Draws the file at its own size on a black frame moduleDotY high: moduleDotX wide, or with
+    ''' fit32 the file's width rounded up to a multiple of 32. A missing or unreadable file throws.
+    ''' </summary>
+    Private Function BmpFileToBitmap(ByVal file As String, ByVal fit32 As Boolean, ByVal invertf As Boolean) As Bitmap
+        ' The file is opened as a stream so its path is resolved like every other file the
+        ' program reads.
+        Using fs As New System.IO.FileStream(file, System.IO.FileMode.Open, System.IO.FileAccess.Read), src As Image = Image.FromStream(fs)
+            Dim w As Integer = CommonModule.GU.moduleDotX
+            If fit32 Then w = 32 * ((src.Width - 1) \ 32 + 1)
+            Dim img As New Bitmap(w, CommonModule.GU.moduleDotY)
+            Using grp As Graphics = Graphics.FromImage(img)
+                grp.Clear(Color.Black)
+                grp.DrawImage(src, 0, 0, src.Width, src.Height)
+            End Using
+            If invertf = True Then
+                For x As Integer = 0 To img.Width - 1
+                    For y As Integer = 0 To img.Height - 1
+                        Dim c As Color = img.GetPixel(x, y)
+                        img.SetPixel(x, y, Color.FromArgb(255 - c.R, 255 - c.G, 255 - c.B))
+                    Next
+                Next
+            End If
+            Return img
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Packs a picture into the module's image bytes in readBmpFile's layout: column by column, one
+    ''' byte per 8-row band from the top, the top dot of a band in bit 7. A dot is lit where the
+    ''' picture is bright. Gives width * (height \ 8) bytes; a 384 x 32 frame gives 1536.
+    ''' </summary>
+    Public Function bitmapToBmpH(ByVal image As Bitmap, ByVal width As Integer, ByVal height As Integer) As Byte()
+        Dim bands As Integer = height \ 8
+        Dim data(width * bands - 1) As Byte
+        Dim v As Integer
+        For x As Integer = 0 To width - 1
+            For b As Integer = 0 To bands - 1
+                v = 0
+                For k As Integer = 0 To 7
+                    v = v * 2
+                    If x < image.Width AndAlso b * 8 + k < image.Height AndAlso image.GetPixel(x, b * 8 + k).GetBrightness >= 0.5 Then v = v + 1
+                Next
+                data(x * bands + b) = v
+            Next
+        Next
+        Return data
+    End Function
+
 End Class
 
 Public Class icfDataClass

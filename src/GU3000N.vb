@@ -1,4 +1,4 @@
-Imports System.IO.Ports
+﻿Imports System.IO.Ports
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
@@ -67,7 +67,9 @@ Partial Friend Class GU3000N
     Dim codegena As Integer
     Dim codegenk As Integer
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
+    Private Sub Sleep(ByVal dwMilliseconds As Integer)
+        Threading.Thread.Sleep(dwMilliseconds)
+    End Sub
 
     '-------------------------------------
     ' バッファ内容取得

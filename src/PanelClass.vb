@@ -105,6 +105,62 @@ Public Class PanelClass
 
 
     ''' <summary>
+    ''' Brings the window up to date with the editing state: the marked line, the page or step
+    ''' frames, sliders, buttons, combo boxes and previews. The text box is put on the current
+    ''' message first, because setting a combo box stores into the current message.
+    ''' </summary>
+    Public Sub display()
+        mesTextBoxSaveLoad()
+
+        For i As Integer = 0 To 7
+            If i = editDan Then
+                Form1.panelFrame.Controls("lineFrame" & i.ToString).BackColor = Color.LightSkyBlue
+            Else
+                Form1.panelFrame.Controls("lineFrame" & i.ToString).BackColor = SystemColors.Control
+            End If
+        Next
+
+        Dim stepf As Boolean = False
+        If editDan <> -1 Then stepf = linef(editDan)
+        Form1.PageTimeLineFrame.Visible = Not stepf
+        Form1.PageEditFrame.Visible = Not stepf
+        Form1.LineTimeLineFrame.Visible = stepf
+        Form1.LineEditFrame.Visible = stepf
+
+        Form1.pageSlider.Maximum = pageNum
+        Form1.pageSlider.Value = editPage + 1
+        Form1.PageLabel.Text = (editPage + 1) & "/" & pageNum
+        dispPageButton()
+        setCombo(Form1.pageActionCombo, page(editPage).PageAction)
+
+        If editDan = -1 Then
+            Form1.mesTextBox.Visible = False
+        ElseIf stepf Then
+            Form1.stepSlider.Maximum = line(editDan).stepNum
+            Form1.stepSlider.Value = editStep(editDan) + 1
+            Form1.stepLabel.Text = (editStep(editDan) + 1) & "/" & line(editDan).stepNum
+            dispStepButton()
+            setCombo(Form1.lineActionCombo, line(editDan).stepmessage(editStep(editDan)).stepAction)
+            setCombo(Form1.lBmpCombo, line(editDan).stepmessage(editStep(editDan)).bmpFile)
+            Form1.lFontCommand.Visible = (line(editDan).stepmessage(editStep(editDan)).bmpFile = My.Resources.inputtext)
+        Else
+            setCombo(Form1.bmpCombo, page(editPage).message(editDan).bmpFile)
+            Form1.fontCommand.Visible = (page(editPage).message(editDan).bmpFile = My.Resources.inputtext)
+        End If
+
+        browserStartSync(-1)
+    End Sub
+
+    ''' <summary>
+    ''' Selects item in combo when the list holds it and it is not selected already.
+    ''' </summary>
+    Private Sub setCombo(ByVal combo As System.Windows.Forms.ComboBox, ByVal item As String)
+        If combo.Text <> item AndAlso combo.Items.Contains(item) Then
+            combo.SelectedItem = item
+        End If
+    End Sub
+
+    ''' <summary>
     ''' The range checks set a baseline, and the first and last checks after them override it, so
     ''' their order matters. With one step both checks apply and only Inc stays enabled.
     ''' </summary>

@@ -166,7 +166,7 @@ Public Class ViewForm
             End Using
 
             'transition時の背景画像のコピー
-            System.IO.File.Copy(homeDir & ".\actfiles\line" & lafDir(icfPanel.line(dan).stepmessage(editStep(dan)).stepAction) & ".gif", tmpDir & "\bg" & dan.ToString() & ".gif", True)
+            System.IO.File.Copy(actDir & "\line" & lafDir(icfPanel.line(dan).stepmessage(editStep(dan)).stepAction) & ".gif", tmpDir & "\bg" & dan.ToString() & ".gif", True)
             ' Wait motions carry a variant number after a space. Variants 1 to 3 hand over to a
             ' DHTML page with the row number as the query and leave without writing dest. An
             ' unmatched motion leaves dest empty and shows a blank page.
