@@ -601,7 +601,7 @@ l1:
         ' White becomes transparent so the background GIF shows through.
         drawBitmap.MakeTransparent(Color.White)
         Try
-            drawBitmap.Save(tmpDir & "\browser" + dan.ToString + ".png", System.Drawing.Imaging.ImageFormat.Png)
+            savePng(drawBitmap, tmpDir & "\browser" + dan.ToString + ".png")
         Catch kkk As Exception
             MsgBox(kkk.Message & vbCrLf & tmpDir & "\browser" + dan.ToString + ".png")
         End Try
@@ -634,7 +634,7 @@ l1:
 
         drawBitmap.MakeTransparent(Color.Black)
         Try
-            drawBitmap.Save(tmpDir & "\browser" + dan.ToString + ".png", System.Drawing.Imaging.ImageFormat.Png)
+            savePng(drawBitmap, tmpDir & "\browser" + dan.ToString + ".png")
         Catch kkk As Exception
             MsgBox(kkk.Message & vbCrLf & tmpDir & "\browser" + dan.ToString + ".png")
         End Try

@@ -289,7 +289,7 @@ Public Class ViewForm
         Try
             ' This overwrites the file browserStart links as ./tmp/browserN.png. On failure only a
             ' message appears, and the earlier image stays in place.
-            dest.Save(tmpDir & "\browser" & dan.ToString() & ".png", ImageFormat.Png)
+            savePng(dest, tmpDir & "\browser" & dan.ToString() & ".png")
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & tmpDir & "\browser" & dan.ToString() & ".png", , )
         End Try
@@ -326,7 +326,7 @@ Public Class ViewForm
         dest.MakeTransparent(Color.Black)
 
         Try
-            dest.Save(tmpDir & "\browser" & dan.ToString() & ".png", ImageFormat.Png)
+            savePng(dest, tmpDir & "\browser" & dan.ToString() & ".png")
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & tmpDir & "\browser" & dan.ToString() & ".png", , )
         End Try

@@ -66,6 +66,16 @@ Module CommonModule
     End Function
 
     ''' <summary>
+    ''' Saves img as PNG through a file stream, so fileName is resolved like every other path the
+    ''' program opens; GDI+ would take it as it is.
+    ''' </summary>
+    Public Sub savePng(ByVal img As Image, ByVal fileName As String)
+        Using fs As New IO.FileStream(fileName, IO.FileMode.Create)
+            img.Save(fs, System.Drawing.Imaging.ImageFormat.Png)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Lists the files with extension ext below folder: each file's name without extension, as a
     ''' combo box shows it, mapped to its path below folder without extension ("\name").
     ''' </summary>

@@ -62,6 +62,36 @@ Public Class App
         Return target.GetType().GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(target, args)
     End Function
 
+    ''' <summary>
+    ''' Lays out a new panel of n lines, the lines in stepLines in step mode, as panelReset and
+    ''' layout do after the panel settings change.
+    ''' </summary>
+    Public Shared Sub NewPanel(ByVal n As Integer, ParamArray stepLines() As Integer)
+        Form1.panelReset()
+        icfPanel.danNum = n
+        For i As Integer = 0 To 7
+            icfPanel.linef(i) = Array.IndexOf(stepLines, i) >= 0
+        Next
+        icfPanel.layout()
+        icfPanel.display()
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the preview of line dan.
+    ''' </summary>
+    Public Shared Sub ClickLine(ByVal dan As Integer)
+        Invoke(Form1, "mesBrowser0_MouseClick1", Form1.panelFrame.Controls("lineFrame" & dan).Controls("mesBrowser" & dan), New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+    End Sub
+
+    Public Shared Sub TypeText(ByVal text As String)
+        Form1.mesTextBox.Text = text
+        Invoke(Form1, "ProcessDialogKey", Keys.Enter)
+    End Sub
+
+    Public Shared Function Preview(ByVal dan As Integer) As Byte()
+        Return File.ReadAllBytes(tmpDir & "\browser" & dan & ".png")
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If Directory.Exists(homeDir) Then Directory.Delete(homeDir, True)
         If Not hadRoot AndAlso Directory.Exists("/zaltevan") Then Directory.Delete("/zaltevan", True)
