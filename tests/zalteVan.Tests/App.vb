@@ -94,6 +94,7 @@ Public Class App
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Directory.Exists(homeDir) Then Directory.Delete(homeDir, True)
+        If Directory.Exists(PanelTests.panelDir) Then Directory.Delete(PanelTests.panelDir, True)
         If Not hadRoot AndAlso Directory.Exists("/zaltevan") Then Directory.Delete("/zaltevan", True)
     End Sub
 End Class

@@ -4,7 +4,7 @@ Imports System.Threading
 
 <Collection("app")>
 Public Class PanelTests
-    Private Shared ReadOnly panelDir As String = Path.Combine(Path.GetTempPath(), "zalteVan-panel")
+    Friend Shared ReadOnly panelDir As String = Path.Combine(Path.GetTempPath(), "zalteVan-panel")
     Private Shared port As Integer = 0
 
     ''' <summary>
