@@ -651,8 +651,8 @@ Partial Public Class Form1
 
     Private Sub 画像ファイルの管理BToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 画像ファイルの管理BToolStripMenuItem.Click
 
-        ' /root opens a new Explorer window rooted at the folder.
-        System.Diagnostics.Process.Start("EXPLORER.EXE", "/n,/root," + imageDir)
+        ' /root opens a new Explorer window rooted at the folder, quoted so that it arrives whole.
+        System.Diagnostics.Process.Start("EXPLORER.EXE", "/n,/root,""" + imageDir + """")
 
     End Sub
 
@@ -706,8 +706,8 @@ Partial Public Class Form1
 
     Private Sub ページアクションのインポートPToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ページアクションのインポートPToolStripMenuItem.Click
 
-        ' The path is built from the line count, e.g. danNum 4 gives "...\page\4line\".
-        System.Diagnostics.Process.Start("EXPLORER.EXE", "/n,/root," + actDir + "\page\" + CStr(icfPanel.danNum) + "line\")
+        ' The path is built from the line count, e.g. danNum 4 gives "...\page\4line".
+        System.Diagnostics.Process.Start("EXPLORER.EXE", "/n,/root,""" + actDir + "\page\" + CStr(icfPanel.danNum) + "line""")
 
     End Sub
     Private Sub ラインアクションのインポートLToolStripMenuItem_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles ラインアクションのインポートLToolStripMenuItem.MouseEnter
@@ -719,7 +719,7 @@ Partial Public Class Form1
 
     Private Sub ラインアクションのインポートLToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ラインアクションのインポートLToolStripMenuItem.Click
 
-        System.Diagnostics.Process.Start("EXPLORER.EXE", "/n,/root," + actDir + "\line\")
+        System.Diagnostics.Process.Start("EXPLORER.EXE", "/n,/root,""" + actDir + "\line""")
 
     End Sub
 

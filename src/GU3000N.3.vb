@@ -1,4 +1,4 @@
-﻿#Region "Imports"
+#Region "Imports"
 
 Imports System.IO
 #End Region

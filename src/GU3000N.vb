@@ -1,4 +1,4 @@
-﻿Imports System.IO.Ports
+Imports System.IO.Ports
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
