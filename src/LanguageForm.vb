@@ -12,6 +12,10 @@ Public Class LanguageForm
     End Sub
 
     Private Sub OkButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkButton.Click
+        If CultureCombo.Text <> My.Settings.Culture Then
+            ' Each language keeps its own folders, so the next start imports the initial files there.
+            My.Settings.initialized = False
+        End If
         My.Settings.Culture = CultureCombo.Text
         My.Settings.Save()
         Me.Tag = "OK"

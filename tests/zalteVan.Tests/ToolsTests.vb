@@ -57,7 +57,9 @@ Public Class ToolsTests
                         Assert.Equal("OK", f.Tag)
                     End Using
                     Assert.Equal("ja-JP", s.Culture)
+                    Assert.False(s.initialized)
                     s.Culture = App.Culture
+                    s.initialized = True
                 End Sub)
     End Sub
 End Class
