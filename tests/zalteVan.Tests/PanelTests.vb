@@ -98,4 +98,23 @@ Public Class PanelTests
                     Assert.True(OutputTests.FrameAt(got, 0, New Byte() {&H1F, &H28, &H65, &H10, 0, 0, 1}) >= 0)
                 End Sub)
     End Sub
+    <Fact>
+    Public Sub StartDatDroppedOnAPanelButtonIsSentAsItIs()
+        App.Run(Sub()
+                    Dim s = zalteVan.My.MySettings.Default
+                    Dim dropped = Path.Combine(Path.GetTempPath(), "START.DAT")
+                    File.WriteAllBytes(dropped, MCB028.toStartDat(onOffMake(True)))
+                    appMode = "MultiPanel"
+                    s.commList = "P1;N;TCP;127.0.0.1;" & PanelPort() & ";True;false;false;false;false;false;false;false;false;false"
+                    s.groupName = "all;;;;;;;;;"
+                    Using f As New SendForm()
+                        f.Show()
+                        Dim button = f.UniPanel.Controls("Button0")
+                        App.Invoke(f, "UniButton_DragDrop", button, New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {dropped}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+                    End Using
+                    Assert.Equal(File.ReadAllBytes(dropped), File.ReadAllBytes(Path.Combine(panelDir, "START.DAT")))
+                    File.Delete(dropped)
+                    appMode = s.appMode
+                End Sub)
+    End Sub
 End Class
