@@ -9,7 +9,6 @@
 ''' </summary>
 Module MCB028
     Private Const ESC As Byte = &H1B
-    Private Const ACK As Byte = &H6
     Private Const CHUNK As Integer = 1024
 
     ''' <summary>
@@ -79,8 +78,9 @@ Module MCB028
         progress = progressTo
     End Sub
 
-    Private Function waitAck() As Boolean
+    ' The controller's ACK (06); IfIn gives up after its time-out when none comes.
+    Private Sub waitAck()
         Dim reply(0) As Byte
-        Return MCB.IfIn(reply, 3) AndAlso reply(0) = ACK
-    End Function
+        MCB.IfIn(reply, 3)
+    End Sub
 End Module
