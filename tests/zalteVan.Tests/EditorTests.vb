@@ -120,4 +120,23 @@ Public Class EditorTests
                     End Using
                 End Sub)
     End Sub
+
+    <Fact>
+    Public Sub SavedDocumentOpensAsItWasSaved()
+        App.Run(Sub()
+                    OutputTests.TwoLineDocument()
+                    icfPanel.pageNum = 2
+                    icfPanel.page(1).message(0).bmpFile = "四角"
+                    Dim saved = icfPanel.Clone()
+                    Dim file = tmpDir & "\two.zaltevan"
+                    saveData(file)
+                    App.Invoke(App.Form1, "新規作成NToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+                    Assert.True(loadData(file))
+                    icfPanel.layout()
+                    icfPanel.display()
+                    Assert.Equal(New Boolean() {False, True}, icfPanel.linef.Take(2))
+                    Assert.True(saved = icfPanel)
+                    Assert.True(compData())
+                End Sub)
+    End Sub
 End Class
