@@ -148,8 +148,9 @@ Public Class CommSettingForm
                                 Catch
                                     row.Cells(c).Value = False
                                 End Try
+                            Else
+                                row.Cells(c).Value = brr(c)
                             End If
-                            row.Cells(c).Value = brr(c)
                         Next
 
                         .Rows.Add(row)
@@ -334,9 +335,10 @@ Public Class CommSettingForm
                         End Try
                     End If
                 Next
-                clmn(r) = l.Substring(0, l.Length - 1)
+                ' A row without a name, left out as OK leaves it out, adds no line.
+                If l <> "" Then clmn(r) = l.Substring(0, l.Length - 1)
             Next
-            csvLine = String.Join(vbCrLf, clmn)
+            csvLine = String.Join(vbCrLf, clmn.Where(Function(x) x IsNot Nothing))
             'マウスがドラッグされた位置にあるカラムを調べる
             Dim dgv As DataGridView = DirectCast(sender, DataGridView)
             ' The export drag starts only on empty grid area, so Shift-clicks on cells still
@@ -387,9 +389,10 @@ Public Class CommSettingForm
                         End Try
                     End If
                 Next
-                clmn(r) = l.Substring(0, l.Length - 1)
+                ' A row without a name, left out as OK leaves it out, adds no line.
+                If l <> "" Then clmn(r) = l.Substring(0, l.Length - 1)
             Next
-            csvLine = String.Join(vbCrLf, clmn)
+            csvLine = String.Join(vbCrLf, clmn.Where(Function(x) x IsNot Nothing))
 
             Dim data As DataObject = New DataObject
             Dim tmp As String = tmpDir & "\zalteVanCommList.itl"
@@ -409,7 +412,7 @@ Public Class CommSettingForm
             ' Only the first dropped file is checked, and its name must match exactly, case
             ' included. Otherwise Effect stays None and the drop is refused.
             If System.IO.Path.GetFileName(tmp) = "zalteVanCommList.itl" Then
-                e.Effect = DragDropEffects.Link
+                e.Effect = DragDropEffects.Copy
             End If
         End If
     End Sub

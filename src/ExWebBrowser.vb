@@ -27,25 +27,24 @@ Public Class ExWebBrowser
         ' When message &H21 arrives, each button is checked separately, so several held buttons
         ' raise several events.
         If m.Msg = &H21 Then
-            ' Control.MousePosition gives screen coordinates, not coordinates relative to this
-            ' control.
-            Dim mX As Integer = Control.MousePosition.X
-            Dim mY As Integer = Control.MousePosition.Y
+            ' Control.MousePosition gives screen coordinates, made relative to this control.
+            Dim mX As Integer = Me.PointToClient(Control.MousePosition).X
+            Dim mY As Integer = Me.PointToClient(Control.MousePosition).Y
 
-            ' A nonzero Short from GetAsyncKeyState converts to True.
-            If ExWebBrowser.GetAsyncKeyState(VirtualKeyCodes.VK_LBUTTON) Then
+            ' The high bit of GetAsyncKeyState's Short is set while the button is held.
+            If ExWebBrowser.GetAsyncKeyState(VirtualKeyCodes.VK_LBUTTON) And &H8000 Then
                 Me.OnMouseClick(New MouseEventArgs(MouseButtons.Left, 1, mX, mY, 0))
             End If
-            If ExWebBrowser.GetAsyncKeyState(VirtualKeyCodes.VK_RBUTTON) Then
+            If ExWebBrowser.GetAsyncKeyState(VirtualKeyCodes.VK_RBUTTON) And &H8000 Then
                 Me.OnMouseClick(New MouseEventArgs(MouseButtons.Right, 1, mX, mY, 0))
             End If
-            If ExWebBrowser.GetAsyncKeyState(VirtualKeyCodes.VK_MBUTTON) Then
+            If ExWebBrowser.GetAsyncKeyState(VirtualKeyCodes.VK_MBUTTON) And &H8000 Then
                 Me.OnMouseClick(New MouseEventArgs(MouseButtons.Middle, 1, mX, mY, 0))
             End If
-            If ExWebBrowser.GetAsyncKeyState(VirtualKeyCodes.VK_XBUTTON1) Then
+            If ExWebBrowser.GetAsyncKeyState(VirtualKeyCodes.VK_XBUTTON1) And &H8000 Then
                 Me.OnMouseClick(New MouseEventArgs(MouseButtons.XButton1, 1, mX, mY, 0))
             End If
-            If ExWebBrowser.GetAsyncKeyState(VirtualKeyCodes.VK_XBUTTON2) Then
+            If ExWebBrowser.GetAsyncKeyState(VirtualKeyCodes.VK_XBUTTON2) And &H8000 Then
                 Me.OnMouseClick(New MouseEventArgs(MouseButtons.XButton2, 1, mX, mY, 0))
             End If
         End If

@@ -59,6 +59,7 @@ Partial Public Class Form1
                     wc.DownloadFile(url, filename)
                     wc.Dispose()         ' Webクライアント開放
                 Catch
+                    wc.Dispose()
                     MsgBox("Download Error!", MsgBoxStyle.Critical, "ERROR")
                     Exit Sub
                 End Try
@@ -481,6 +482,8 @@ Partial Public Class Form1
 
 
     Private Sub 開くOToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 開くOToolStripMenuItem.Click
+
+        If changedSaveCheck() = False Then Exit Sub
 
         Dim openDia As New OpenFileDialog()
 

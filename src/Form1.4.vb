@@ -121,9 +121,9 @@ Partial Public Class Form1
     Private Sub PCからの通信制御PToolStripMenuItem_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles PCからの通信制御PToolStripMenuItem.MouseEnter
         Select Case My.Settings.exportMode
             Case "TCP", "TCPDIRECT"
-                表示パネルへの通信登録PToolStripMenuItem.ToolTipText = "TCP[" & My.Settings.ipAddress & " " & My.Settings.tcpPort & "]"
+                PCからの通信制御PToolStripMenuItem.ToolTipText = "TCP[" & My.Settings.ipAddress & " " & My.Settings.tcpPort & "]"
             Case "COM", "COMDIRECT"
-                表示パネルへの通信登録PToolStripMenuItem.ToolTipText = My.Settings.commPort + " [" + My.Settings.commSetting + "]"
+                PCからの通信制御PToolStripMenuItem.ToolTipText = My.Settings.commPort + " [" + My.Settings.commSetting + "]"
         End Select
     End Sub
 
@@ -648,11 +648,13 @@ Partial Public Class Form1
             icfPanel.page(editPage + 1) = New PageClass
 
             ' Holding Ctrl makes the new page a clone of the current one, carrying over the text
-            ' and font still in the text box for the selected line.
+            ' and font still in the text box for the selected line, if one is selected.
             If (Control.ModifierKeys And Keys.Control) = Keys.Control Then
                 icfPanel.page(editPage + 1) = icfPanel.page(editPage).Clone
-                icfPanel.page(editPage + 1).message(editDan).text = mesTextBox.Text
-                icfPanel.page(editPage + 1).message(editDan).font = mesTextBox.Font
+                If editDan >= 0 Then
+                    icfPanel.page(editPage + 1).message(editDan).text = mesTextBox.Text
+                    icfPanel.page(editPage + 1).message(editDan).font = mesTextBox.Font
+                End If
             End If
 
             editPage = editPage + 1

@@ -938,9 +938,8 @@ Error_Renamed:
             printBmpFileFrombufXY = False
             Exit Function
         Else
-            ' xsize * (ysize \ 8) equals readBmpFileXY's output only when ysize is a multiple of
-            ' 8.
-            printBmpFrombuf(xsize * (ysize \ 8), bmph)
+            ' The count matches readBmpFileXY's output, as in printBmpFileFrombufP.
+            printBmpFrombuf(xsize * ((ysize - 1) \ 8 + 1), bmph)
 
             '描画終了
             printBmpFileFrombufXY = True
@@ -953,9 +952,8 @@ Error_Renamed:
             printBmpFileFrombufXYfit = False
             Exit Function
         Else
-            ' The count comes from the file's size, while bmph holds moduleDotX * (moduleDotY \ 8)
-            ' packed bytes.
-            printBmpFrombuf(xsize * (ysize \ 8), bmph)
+            ' bmph holds moduleDotX * (moduleDotY \ 8) packed bytes, whatever the file's size.
+            printBmpFrombuf(moduleDotX * (moduleDotY \ 8), bmph)
             printBmpFileFrombufXYfit = True
         End If
     End Function

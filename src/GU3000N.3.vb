@@ -189,16 +189,9 @@ Partial Friend Class GU3000N
 
         ifOut(d)
     End Sub
-    Public Sub userFontDefine(ByRef table As Integer, ByRef s As Integer, ByRef ddata() As Byte)
+    Public Sub userFontDefine(ByRef table As Integer, ByVal s As Integer, ByRef ddata() As Byte)
         Dim i As Object
         Dim d() As Byte
-        ReDim d(4 + (s * 128))
-        d(0) = &H1F
-        d(1) = &H28    'Fn
-        d(2) = &H65    'a
-        d(3) = &H13 'pL
-        d(4) = CByte(table)
-
         Select Case table
             Case 1
                 s = 6
@@ -207,6 +200,13 @@ Partial Friend Class GU3000N
             Case 4
                 s = 64
         End Select
+
+        ReDim d(4 + (s * 128))
+        d(0) = &H1F
+        d(1) = &H28    'Fn
+        d(2) = &H65    'a
+        d(3) = &H13 'pL
+        d(4) = CByte(table)
 
         For i = 0 To 128 * s - 1
             d(5 + i) = ddata(i)
@@ -277,7 +277,7 @@ Partial Friend Class GU3000N
     Public Sub fromRamMacroDefine(ByRef macroData() As Byte, ByRef dataLength As Integer)
         Dim i As Object
         Dim d() As Byte
-        ReDim d(8 + dataLength)
+        ReDim d(3 + dataLength)
         d(0) = &H1F
         d(1) = &H3A
         d(2) = dataLength Mod 256

@@ -794,6 +794,7 @@ Partial Class GU3000N
                             st_pos = InStr(1, lineh(l), "To")
                             If st_pos = 0 Then
                                 MsgBox("Toが見つかりません。", MsgBoxStyle.OkOnly)
+                                mErrorMessage = "Toが見つかりません。>> " & lineh(l)
                                 compile = False
                                 Exit Function
                             End If
@@ -1051,6 +1052,7 @@ Partial Class GU3000N
                                     caseserial(selLevel) = -1
                                     If selLevel < 0 Then
                                         MsgBox("End Select に対応する Select Case が見つかりません。", MsgBoxStyle.OkOnly)
+                                        mErrorMessage = "End Select に対応する Select Case が見つかりません。>> " & lineh(l)
                                         compile = False
                                         Exit Function
                                     Else
@@ -1069,6 +1071,7 @@ Partial Class GU3000N
 
                                     If iflevel < 0 Then
                                         MsgBox("End If に対応する If が見つかりません。", MsgBoxStyle.OkOnly)
+                                        mErrorMessage = "End If に対応する If が見つかりません。>> " & lineh(l)
                                         compile = False
                                         Exit Function
                                     Else
@@ -1200,6 +1203,8 @@ Partial Class GU3000N
                                 Else
 
                                     'それ以外は計算値（単数）
+                                    ' An empty string item before this one left binaryh empty.
+                                    ReDim binaryh(0)
                                     pout2 = hikisu(j1)
                                     res_siki = code_siki(Trim(pout2))
                                     If res_siki = "code_siki_error" Then GoTo Err_code
@@ -1333,6 +1338,7 @@ Partial Class GU3000N
                                 ' An assignment needs at least three space-separated tokens.
                                 If UBound(line2) <= 1 Then
                                     MsgBox("文法エラー 　行：", MsgBoxStyle.OkOnly)
+                                    mErrorMessage = "文法エラー >> " & lineh(l)
                                     compile = False
                                     Exit Function
                                 End If
@@ -1437,6 +1443,11 @@ Partial Class GU3000N
                                         End If
                                     End If
 
+                                Else
+                                    ' Neither a Sub call nor an assignment.
+                                    compile = False
+                                    mErrorMessage = "文法エラー >> " & lineh(l)
+                                    Exit Function
                                 End If
 
                             End If
@@ -1471,7 +1482,7 @@ Partial Class GU3000N
                 i5 = st_i3 \ 3 + 2
                 If ListLabelA(j7) = "" Then
                     compile = False
-                    mErrorMessage = "ラベルが見つかりません。>> " & lineh(l)
+                    mErrorMessage = "ラベルが見つかりません。>> " & ListLabelH(j7)
                     Exit Function
                 End If
                 ' The placeholder index is found in mcode, but its address is empty when the label
@@ -1490,19 +1501,20 @@ Partial Class GU3000N
             Loop
         Next
 
-        If iflevel > 0 Then
+        ' The levels start at -1, so 0 means one block is still open. l is past the last line.
+        If iflevel >= 0 Then
             compile = False
-            mErrorMessage = "If に対応する End If が見つかりません。>> " & lineh(l)
+            mErrorMessage = "If に対応する End If が見つかりません。"
             Exit Function
         End If
-        If selLevel > 0 Then
+        If selLevel >= 0 Then
             compile = False
-            mErrorMessage = "SelectCase に対応する End Select が見つかりません。>> " & lineh(l)
+            mErrorMessage = "SelectCase に対応する End Select が見つかりません。"
             Exit Function
         End If
-        If forlevel > 0 Then
+        If forlevel >= 0 Then
             compile = False
-            mErrorMessage = "For に対応する Next が見つかりません。>> " & lineh(l)
+            mErrorMessage = "For に対応する Next が見つかりません。"
             Exit Function
         End If
 

@@ -179,6 +179,8 @@ Partial Friend Class GU3000N
         For sprey = 0 To UBound(sp)
             ' Repeated spaces leave empty strings after Split.
             If sp(sprey) <> "" Then
+                ' Word operators are ranked in any case and passed on as Mod, And, Or and Xor.
+                If yusendo(sp(sprey)) < 5 Then sp(sprey) = StrConv(sp(sprey), VbStrConv.ProperCase)
                 ' Pops ranks equal or higher, so equal-rank operators associate left. Operands
                 ' rank 5, so a stacked operand moves to output as soon as the next token arrives.
                 ' "(" ranks 6 and is never popped here.

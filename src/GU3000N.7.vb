@@ -134,7 +134,7 @@ Partial Friend Class GU3000N
         Select Case mode
             Case "=", "+", "-", "*", "/"
                 data(3) = Asc(mode)
-            Case "mod"
+            Case "Mod"
                 data(3) = &H25
             Case "Or"
                 data(3) = &H7C
@@ -425,8 +425,7 @@ Partial Friend Class GU3000N
                 mcode = Left(mcode, ix - 1) & "04 00 4A 50 " & Mid(mcode, ix + 84)
                 If codegena > ix - 1 Then codegena = codegena - 72
                 If codegenk > ix - 1 Then codegenk = codegenk - 72
-                ' Only label entries 0 to 255 are adjusted here, against 0 to 4095 in optimize_if.
-                For l = 0 To 255
+                For l = 0 To 4095
                     If ListLabelH(l) <> "" Then
                         iy = Val("&h" & ListLabelA(l))
                         If iy > ix \ 3 Then

@@ -48,6 +48,7 @@ Partial Class GU3000N
 
         TextToBitmap = img
         grp.Dispose()
+        sf.Dispose()
     End Function
 
     Public Function TextToBitmapFrame(
@@ -88,6 +89,7 @@ Partial Class GU3000N
         b = TextToBitmap(text, font, fontVertical, 32 * ((h - 1) \ 32 + 1), CommonModule.GU.moduleDotY, invertf)
         img.Dispose()
         grp.Dispose()
+        sf.Dispose()
 
         Return b
     End Function

@@ -417,6 +417,7 @@ Partial Friend Class GU3000N
         Dim buf(255) As Byte
         Dim fin As Integer
         Dim retp As Integer
+        Dim got As Integer
         Dim Addresp As IPEndPoint
         Dim udpres() As Byte
 
@@ -441,16 +442,20 @@ Partial Friend Class GU3000N
                         End If
                     Loop
                 Case "LAN", "TCP"
-                    ' TCP always waits 3 seconds; timeOutSec applies only to COM.
+                    ' TCP always waits 3 seconds; COM and UDP wait timeOutSec.
                     objTcpClient.ReceiveTimeout = 3000
                     Do
-                        retp = objNetStream.Read(buf, retp, buf.Length - retp) + retp
+                        got = objNetStream.Read(buf, retp, buf.Length - retp)
+                        ' A closed connection reads 0 bytes and brings no more.
+                        If got = 0 Then Exit Do
+                        retp = got + retp
                         If retp >= fin Then
                             data = buf
                             Return True
                         End If
                     Loop
                 Case "UDP"
+                    objUdpClient.Client.ReceiveTimeout = timeOutSec * 1000
                     Do
                         Addresp = Nothing
                         udpres = objUdpClient.Receive(Addresp)
@@ -497,7 +502,7 @@ Partial Friend Class GU3000N
     '-------------------------------------
     Public Function printTextNum(ByRef text As String) As Integer
         '出力文字列バイト数を返す
-        Return System.Text.Encoding.Default.GetBytes(text).Length
+        Return System.Text.Encoding.GetEncoding("shift-jis").GetBytes(text).Length
     End Function
 
 
@@ -958,7 +963,7 @@ Partial Friend Class GU3000N
         buf(3) = CByte(&H1)
         ' The address is 24-bit little-endian. For example, 70000 is sent as 112, 17, 1.
         buf(4) = CByte(address Mod 256)
-        buf(5) = CByte(address Mod 65536 \ 256)
+        buf(5) = CByte((address Mod 65536) \ 256)
         buf(6) = CByte(address \ 65536)
         ' dataLength is 16-bit little-endian, from 0 to 65535.
         buf(7) = CByte(dataLength Mod 256)

@@ -61,6 +61,7 @@ Public Class PanelClass
         If c1.pageNum <> c2.pageNum Then Return (False)
         For i As Integer = 0 To 7
             If c1.line(i) <> c2.line(i) Then Return (False)
+            If c1.linef(i) <> c2.linef(i) Then Return (False)
         Next i
         If c1.danNum <> c2.danNum Then Return (False)
 

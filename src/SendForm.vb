@@ -311,7 +311,7 @@ Public Class SendForm
                 '閉じない
 
             Case "ButtonG0", "ButtonG1", "ButtonG2", "ButtonG3", "ButtonG4", "ButtonG5", "ButtonG6", "ButtonG7", "ButtonG8", "ButtonG9"
-                If errorIndex = 0 Then
+                If errorIndex = -1 Then
                     '閉じない
                     For ii As Integer = 0 To UBound(MUniButton)
                         MUniButton(ii).BackColor = Color.Transparent

@@ -88,10 +88,10 @@ Partial Module codeModule
                         fontVertIcal = icfPanel.line(dan).stepmessage(i).fontVertical
                 End Select
                 If LCase(Left(actionLine(actConvert(icfPanel.line(dan).stepmessage(i).stepAction)), 4)) = "wait" Then     'Static text ?
-                    bmpFrom = GU.bitmapToBmpH(GU.TextToBitmapFrame(icfPanel.line(dan).stepmessage(i).text, icfPanel.line(dan).stepmessage(i).font, fontVertIcal, False), GU.moduleDotX, GU.moduleDotY)     '１色ずつスクロール
+                    bmpFrom = GU.bitmapToBmpH(GU.TextToBitmapFrame(mText, icfPanel.line(dan).stepmessage(i).font, fontVertIcal, False), GU.moduleDotX, GU.moduleDotY)     '１色ずつスクロール
                     stepDotX = GU.moduleDotX
                 Else
-                    mImage = GU.TextToBitmap32fit(icfPanel.line(dan).stepmessage(i).text, icfPanel.line(dan).stepmessage(i).font, fontVertIcal, False)
+                    mImage = GU.TextToBitmap32fit(mText, icfPanel.line(dan).stepmessage(i).font, fontVertIcal, False)
                     stepDotX = mImage.Width
                     bmpFrom = GU.bitmapToBmpH(mImage, mImage.Width, mImage.Height)      '24ビットカラーを3残し以外0にする。
                 End If

@@ -171,7 +171,7 @@ Partial Module codeModule
             Case "Row"
                 ' Only the one row named in cell(1) receives this command.
                 GU.moduleAdd = Val(cell(1))
-                If icfPanel.linef(GU.moduleAdd) = False And GU.moduleAdd <= icfPanel.danNum - 1 Then
+                If GU.moduleAdd >= 0 AndAlso GU.moduleAdd <= icfPanel.danNum - 1 AndAlso icfPanel.linef(GU.moduleAdd) = False Then
                     ReDim data(5)
                     data(0) = &H1F
                     data(1) = &H4C
@@ -205,7 +205,7 @@ Partial Module codeModule
                 moment = Split(cell(1), ",")
 
                 GU.moduleAdd = Val(moment(1))
-                If icfPanel.linef(GU.moduleAdd) = False And GU.moduleAdd <= icfPanel.danNum - 1 Then
+                If GU.moduleAdd >= 0 AndAlso GU.moduleAdd <= icfPanel.danNum - 1 AndAlso icfPanel.linef(GU.moduleAdd) = False Then
 
 
                     ReDim data(7)
@@ -260,7 +260,7 @@ Partial Module codeModule
                 moment = Split(cell(1), ",")
 
                 GU.moduleAdd = Val(moment(1))
-                If icfPanel.linef(GU.moduleAdd) = False And GU.moduleAdd <= icfPanel.danNum - 1 Then
+                If GU.moduleAdd >= 0 AndAlso GU.moduleAdd <= icfPanel.danNum - 1 AndAlso icfPanel.linef(GU.moduleAdd) = False Then
 
 
                     ReDim data(23)
@@ -306,7 +306,7 @@ Partial Module codeModule
                 Next
             Case "RowBright"
                 GU.moduleAdd = Val(cell(1))
-                If icfPanel.linef(GU.moduleAdd) = False And GU.moduleAdd <= icfPanel.danNum - 1 Then
+                If GU.moduleAdd >= 0 AndAlso GU.moduleAdd <= icfPanel.danNum - 1 AndAlso icfPanel.linef(GU.moduleAdd) = False Then
                     ReDim data(2)
                     data(0) = &H1F
                     data(1) = &H58
@@ -327,7 +327,7 @@ Partial Module codeModule
 
                             ' One wait byte holds at most 255, so longer waits go out as several
                             ' commands.
-                            For short1 = 1 To add \ 256
+                            For short1 = 1 To add \ 255
                                 ReDim data(4)
                                 data(0) = &H1F
                                 data(1) = &H28
@@ -341,7 +341,7 @@ Partial Module codeModule
                             data(1) = &H28
                             data(2) = &H61
                             data(3) = &H2
-                            data(4) = add Mod 256
+                            data(4) = add Mod 255
                             GU.ifOut(data)
                         End If
 

@@ -112,6 +112,10 @@ Module fileModule
             Return False
         End Try
         fs.Close()
+        If icfData.version <> "v1.0" And icfData.version <> "v2.0" Then
+            MsgBox(My.Resources.wrongfile, MsgBoxStyle.Critical, My.Resources.warning)
+            Return False
+        End If
 
         My.Settings.workDir = Path.GetDirectoryName(fileName)
 
@@ -121,8 +125,7 @@ Module fileModule
         Form1.panelReset
 
         ' v1.0 files have no vertical font fields, so that branch leaves fontVertical as the new
-        ' PanelClass set it. Any other version string leaves the new, empty panel and still
-        ' returns True.
+        ' PanelClass set it.
         Select Case icfData.version
             Case "v1.0"
                 icfPanel.danNum = icfData.dannum
