@@ -137,6 +137,34 @@ Public Class EditorTests
                     Assert.Equal(New Boolean() {False, True}, icfPanel.linef.Take(2))
                     Assert.True(saved = icfPanel)
                     Assert.True(compData())
+                    ' A line switched between page and step mode is a change.
+                    icfPanel.linef(0) = True
+                    Assert.False(compData())
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenAsksToSaveChangesBeforeTheFileDialog()
+        App.Run(Sub()
+                    App.NewPanel(1)
+                    backupData()
+                    App.ClickLine(0)
+                    App.TypeText("changed")
+                    ' Each modal window that opens is cancelled and its title noted.
+                    Dim titles As New List(Of String)
+                    Using t As New Timer With {.Interval = 200}
+                        AddHandler t.Tick, Sub()
+                                               For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                                   titles.Add(f.Text)
+                                                   f.DialogResult = DialogResult.Cancel
+                                               Next
+                                           End Sub
+                        t.Start()
+                        App.Invoke(App.Form1, "開くOToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+                    End Using
+                    Assert.Equal(New String() {zalteVan.My.Resources.ResourceManager.GetString("check")}, titles)
+                    Assert.Equal("changed", icfPanel.page(0).message(0).text)
+                    backupData()
                 End Sub)
     End Sub
 End Class

@@ -25,6 +25,22 @@ Public Class OutputTests
         Return -1
     End Function
 
+    ''' <summary>
+    ''' A monochrome BMP file of width x height dots, all lit, at a lowercase path.
+    ''' </summary>
+    Public Shared Function MonochromeBmp(ByVal width As Integer, ByVal height As Integer) As String
+        Dim stride = ((width + 31) \ 32) * 4
+        Dim data(62 + stride * height - 1) As Byte
+        data(0) = Asc("B") : data(1) = Asc("M") : data(10) = 62 : data(14) = 40
+        data(18) = width Mod 256 : data(19) = width \ 256 : data(22) = height : data(26) = 1 : data(28) = 1
+        For i = 62 To data.Length - 1
+            data(i) = &HFF
+        Next
+        Dim file = Path.Combine(Path.GetTempPath(), "zaltevan-mono.bmp")
+        IO.File.WriteAllBytes(file, data)
+        Return file
+    End Function
+
     <Fact>
     Public Sub PicturesBecomeColumnsOfEightDotBandsTopDotInBit7()
         Using img As New Bitmap(16, 16)
@@ -61,6 +77,60 @@ Public Class OutputTests
         Dim jump As Integer = code.IndexOf("4A 50 ") \ 3
         Dim offset As Integer = CShort(Val("&H" & code.Substring(jump * 3 + 9, 2) & code.Substring(jump * 3 + 6, 2)))
         Assert.Equal(lp, jump + 4 + offset)
+    End Sub
+
+    <Fact>
+    Public Sub CompilerTakesWordOperatorsInAnyCaseAndEmptyStringsAndRefusesUnknownStatements()
+        Dim g As New GU3000N
+        Dim program = Function(body As String) "Sub Start()" & vbCrLf & body & vbCrLf & "End Sub" & vbCrLf
+        g.source = program(" A = 7" & vbCrLf & " B = A Mod 3")
+        Assert.True(g.compile(), g.errorMessage)
+        Dim code As String = g.code
+        g.source = program(" A = 7" & vbCrLf & " B = A mod 3")
+        Assert.True(g.compile(), g.errorMessage)
+        Assert.Equal(code, g.code)
+        ' The comma ends the string, which leaves an empty string before 66.
+        g.source = program(" Print ""a,"", 66")
+        Assert.True(g.compile(), g.errorMessage)
+        Assert.Contains("61 2C 42 ", g.code)
+        g.source = program(" Foo bar baz")
+        Assert.False(g.compile())
+        Assert.Contains("Foo bar baz", g.errorMessage)
+    End Sub
+
+    <Fact>
+    Public Sub BitmapFontAndFrameBufferCommandsCarryAllTheirData()
+        Dim g As New GU3000N With {.ifMode = "BUF"}
+        Dim file = MonochromeBmp(100, 20)
+        ' 100 columns of three 8-dot bands, then one module-sized image.
+        Assert.True(g.printBmpFileFrombufXY(file, 0, 0))
+        Assert.Equal(300, g.bmpFrombufP)
+        Assert.True(g.printBmpFileFrombufXYfit(file, 0, 0))
+        Assert.Equal(300 + g.moduleDotX * (g.moduleDotY \ 8), g.bmpFrombufP)
+        IO.File.Delete(file)
+        ' Table 1 holds 6 * 128 bytes, whatever size the caller gave.
+        Dim size As Integer = 0
+        g.userFontDefine(1, size, New Byte(6 * 128 - 1) {})
+        Assert.Equal(0, size)
+        Assert.Equal(5 + 6 * 128, g.BufP)
+        g.printBmpRam(70000, 1, New Byte() {&HAA})
+        Dim sent(CInt(g.BufP) - 1) As Byte
+        g.getBUF(sent)
+        Assert.Equal(New Byte() {112, 17, 1}, sent.Skip(5 + 6 * 128 + 4).Take(3))
+    End Sub
+
+    <Fact>
+    Public Sub PageActionRowCommandsSkipRowsOutsideThePanel()
+        App.Run(Sub()
+                    App.NewPanel(2)
+                    GU.ifMode = "BUF"
+                    GU.BufP = 0
+                    Assert.True(pafDecode(New String() {"Row", "8", "1", "2", "3", ""}))
+                    Assert.True(pafDecode(New String() {"Pos", "3,-1", "1", "2", "3", ""}))
+                    Assert.Equal(0, GU.BufP)
+                    Assert.True(pafDecode(New String() {"Row", "1", "1", "2", "3", ""}))
+                    Assert.True(GU.BufP > 0)
+                End Sub)
     End Sub
 
     <Fact>

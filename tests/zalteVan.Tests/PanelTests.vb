@@ -99,6 +99,27 @@ Public Class PanelTests
                 End Sub)
     End Sub
     <Fact>
+    Public Sub ReadsEndWhenThePanelClosesTheConnectionOrNeverAnswers()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim g As New GU3000N With {.ifMode = "TCP", .ipAddress = "127.0.0.1", .tcpPort = CType(listener.LocalEndpoint, IPEndPoint).Port}
+        Assert.Equal(0, g.ifOpen())
+        listener.AcceptTcpClient().Close()
+        listener.Stop()
+        Dim read = Tasks.Task.Run(Function() g.IfIn(New Byte(3) {}, 1))
+        Assert.True(read.Wait(10000))
+        Assert.False(read.Result)
+        Using peer As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
+            g = New GU3000N With {.ifMode = "UDP", .ipAddress = "127.0.0.1", .tcpPort = CType(peer.Client.LocalEndPoint, IPEndPoint).Port}
+            Assert.Equal(0, g.ifOpen())
+            g.printCode(65)
+            read = Tasks.Task.Run(Function() g.IfIn(New Byte(3) {}, 1))
+            Assert.True(read.Wait(10000))
+            Assert.False(read.Result)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StartDatDroppedOnAPanelButtonIsSentAsItIs()
         App.Run(Sub()
                     Dim s = zalteVan.My.MySettings.Default

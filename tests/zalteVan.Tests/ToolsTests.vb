@@ -111,6 +111,21 @@ Public Class ToolsTests
                         Assert.True(f.GGroupBox.Controls("ButtonG1").Visible)
                         Assert.Equal("all；", f.GGroupBox.Controls("ButtonG1").Text)
                     End Using
+                    Using f As New CommSettingForm()
+                        f.Show()
+                        ' The saved flags come back as boxes, checked or not.
+                        Assert.Equal(True, f.CommList.Rows(0).Cells(5).Value)
+                        Assert.Equal(False, f.CommList.Rows(1).Cells(5).Value)
+                        ' An exported list dropped on the grid, which the export offers to copy.
+                        Dim itl = tmpDir & "\zalteVanCommList.itl"
+                        File.WriteAllText(itl, "P3;N;TCP;127.0.0.1;10002;False;True;False;False;False;False;False;False;False;False")
+                        Dim drag As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {itl}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+                        App.Invoke(f, "commList_DragEnter", f.CommList, drag)
+                        Assert.Equal(DragDropEffects.Copy, drag.Effect And drag.AllowedEffect)
+                        App.Invoke(f, "commList_DragDrop", f.CommList, drag)
+                        Assert.Equal("P3", f.CommList.Rows(2).Cells(0).Value)
+                        Assert.Equal(True, f.CommList.Rows(2).Cells(6).Value)
+                    End Using
                     appMode = s.appMode
                 End Sub)
     End Sub
