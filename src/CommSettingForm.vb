@@ -335,7 +335,7 @@ Public Class CommSettingForm
                         End Try
                     End If
                 Next
-                ' A row without a name, left out as OK leaves it out, adds no line.
+                ' A row without a name adds no line, as OK leaves it out too.
                 If l <> "" Then clmn(r) = l.Substring(0, l.Length - 1)
             Next
             csvLine = String.Join(vbCrLf, clmn.Where(Function(x) x IsNot Nothing))
@@ -389,7 +389,7 @@ Public Class CommSettingForm
                         End Try
                     End If
                 Next
-                ' A row without a name, left out as OK leaves it out, adds no line.
+                ' A row without a name adds no line, as OK leaves it out too.
                 If l <> "" Then clmn(r) = l.Substring(0, l.Length - 1)
             Next
             csvLine = String.Join(vbCrLf, clmn.Where(Function(x) x IsNot Nothing))
