@@ -90,13 +90,13 @@ Partial Public Class Form1
 #Region "表示"
 
 
-    Private Sub 表示器への通信登録TToolStripMenuItem_Click_1(sender As System.Object, e As System.EventArgs) Handles 表示パネルへの通信登録PToolStripMenuItem.Click
+    Private Sub 表示パネルへの通信登録PToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 表示パネルへの通信登録PToolStripMenuItem.Click
         Dim regist As New SendForm
         regist.ShowDialog()
         regist.Dispose()
     End Sub
 
-    Private Sub 表示器への通信登録TToolStripMenuItem_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles 表示パネルへの通信登録PToolStripMenuItem.MouseEnter
+    Private Sub 表示パネルへの通信登録PToolStripMenuItem_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles 表示パネルへの通信登録PToolStripMenuItem.MouseEnter
         ' The connection tooltip appears only in UniPanel mode. A commMode value not listed leaves
         ' the previous tooltip in place.
         If appMode = "UniPanel" Then
@@ -185,16 +185,16 @@ Partial Public Class Form1
         icfPanel.display()
     End Sub
 
-    Private Sub mesBrowser0_MouseClick1(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles mesBrowser0.MouseClick, mesBrowser1.MouseClick, mesBrowser2.MouseClick, mesBrowser3.MouseClick, mesBrowser4.MouseClick, mesBrowser5.MouseClick, mesBrowser6.MouseClick, mesBrowser7.MouseClick
+    Private Sub mesBrowser_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles mesBrowser0.MouseClick, mesBrowser1.MouseClick, mesBrowser2.MouseClick, mesBrowser3.MouseClick, mesBrowser4.MouseClick, mesBrowser5.MouseClick, mesBrowser6.MouseClick, mesBrowser7.MouseClick
         ' Characters 1 to 10 of the control name are "mesBrowser", so character 11 is the line
         ' digit. Only single-digit suffixes 0 to 7 are recognised.
-        editDan = Val(Mid(CType(sender, Object).name, 11, 1))
+        editDan = Val(Mid(sender.name, 11, 1))
         icfPanel.mesTextBoxSaveLoad()
         icfPanel.display()
 
         ' This moves the text box over the clicked browser by adding the frame, line frame and
         ' browser offsets. BoundsSpecified.Location leaves its size unchanged.
-        mesTextBox.SetBounds(panelFrame.Left + CType(panelFrame.Controls("lineFrame" + editDan.ToString), GroupBox).Left + CType(CType(panelFrame.Controls("lineFrame" + editDan.ToString), GroupBox).Controls("mesBrowser" + editDan.ToString), WebBrowser).Left, panelFrame.Top + CType(panelFrame.Controls("lineFrame" + editDan.ToString), GroupBox).Top + CType(CType(panelFrame.Controls("lineFrame" + editDan.ToString), GroupBox).Controls("mesBrowser" + editDan.ToString), WebBrowser).Top, 0, 0, BoundsSpecified.Location)
+        mesTextBox.SetBounds(panelFrame.Left + panelFrame.Controls("lineFrame" + editDan.ToString).Left + panelFrame.Controls("lineFrame" + editDan.ToString).Controls("mesBrowser" + editDan.ToString).Left, panelFrame.Top + panelFrame.Controls("lineFrame" + editDan.ToString).Top + panelFrame.Controls("lineFrame" + editDan.ToString).Controls("mesBrowser" + editDan.ToString).Top, 0, 0, BoundsSpecified.Location)
 
         ' AutoSize lets the box fit its font, but the height is never allowed below 32.
         mesTextBox.AutoSize = True
@@ -589,8 +589,7 @@ Partial Public Class Form1
         Dim tmpPage As PageClass
 
         If editPage >= 1 Then
-            ' editPage + 1 - 2 is the previous page.
-            tmpPage = icfPanel.page(editPage + 1 - 2).Clone
+            tmpPage = icfPanel.page(editPage - 1).Clone
             ' The pages are swapped through clones so the two slots never share one object.
             icfPanel.page(editPage - 1) = icfPanel.page(editPage).Clone
             icfPanel.page(editPage) = tmpPage.Clone

@@ -280,8 +280,8 @@ Partial Public Class Form1
         For i = 0 To 7
             ' Each preview sits at (16, 15) in its group box and has the module's dot size, e.g.
             ' 384 x 32 for iPD-011.
-            CType(CType(panelFrame.Controls("lineFrame" + i.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" + i.ToString), zalteVan.ExWebBrowser).SetBounds(16, 15, GU.moduleDotX, GU.moduleDotY)
-            CType(CType(panelFrame.Controls("lineFrame" + i.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" + i.ToString), zalteVan.ExWebBrowser).Navigate(homeDir + "\dummy.htm")
+            panelFrame.Controls("lineFrame" + i.ToString).Controls("mesBrowser" + i.ToString).SetBounds(16, 15, GU.moduleDotX, GU.moduleDotY)
+            CType(panelFrame.Controls("lineFrame" + i.ToString).Controls("mesBrowser" + i.ToString), ExWebBrowser).Navigate(homeDir + "\dummy.htm")
         Next
 
         mesTextBox.AutoSize = False

@@ -6,7 +6,7 @@ Partial Public Class Form1
         If editStep(editDan) >= 1 Then
             ' Swaps the current message with the one before it; the guard above keeps index
             ' editStep - 1 at zero or more.
-            Dim sm As StepMessageClass = icfPanel.line(editDan).stepmessage(editStep(editDan) + 1 - 2).Clone()
+            Dim sm As StepMessageClass = icfPanel.line(editDan).stepmessage(editStep(editDan) - 1).Clone()
             icfPanel.line(editDan).stepmessage(editStep(editDan) - 1) = icfPanel.line(editDan).stepmessage(editStep(editDan)).Clone()
             icfPanel.line(editDan).stepmessage(editStep(editDan)) = sm.Clone()
             editStep(editDan) -= 1

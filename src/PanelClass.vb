@@ -84,9 +84,9 @@ Public Class PanelClass
         ' Controls lineFrame0 to lineFrame7 must exist; only the first danNum are shown.
         For i As Integer = 0 To 7
             If i < danNum Then
-                CType(Form1.panelFrame.Controls("lineFrame" & i.ToString), System.Windows.Forms.GroupBox).Visible = True
+                Form1.panelFrame.Controls("lineFrame" & i.ToString).Visible = True
             Else
-                CType(Form1.panelFrame.Controls("lineFrame" & i.ToString), System.Windows.Forms.GroupBox).Visible = False
+                Form1.panelFrame.Controls("lineFrame" & i.ToString).Visible = False
             End If
         Next
 
@@ -354,9 +354,7 @@ l1:
 
     Public Sub browserStart(ByVal dan As Integer)
         Dim webBrowserHeight As Integer
-        webBrowserHeight = CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Height
-        Dim webBrowserWidth As Integer
-        webBrowserWidth = CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Width
+        webBrowserHeight = Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString).Height
 
         Dim htmlhead As String
         ' The default display type uses ./actfiles; any other type uses a folder suffixed with its
@@ -367,22 +365,19 @@ l1:
             htmlhead = "./actfiles_" & My.Settings.displayType
         End If
 
-        Dim actionScript As Object = ""
+        Dim actionScript As String = ""
         Dim frameClip As Boolean
-        Dim imageFile As String
+        Dim actionFile As String
         Dim actionCode As String
         Dim speed As String
-        Dim activeTime As Integer
         Dim bgmenuFile As String
         Dim tmpImageFile As String
 
         If linef(dan) = True Then
-            'imageFile
-            activeTime = FreeFile()
-            imageFile = actDir & "\line\" & lafDir(icfPanel.line(dan).stepmessage(editStep(dan)).stepAction) & ".laf"
+            actionFile = actDir & "\line\" & lafDir(icfPanel.line(dan).stepmessage(editStep(dan)).stepAction) & ".laf"
             ' The .laf file's first line is the action code and its second the speed, read as
             ' Shift_JIS. The speed must parse as a number for the scroll case.
-            Using sr As New System.IO.StreamReader(imageFile, System.Text.Encoding.GetEncoding("Shift_JIS"))
+            Using sr As New System.IO.StreamReader(actionFile, System.Text.Encoding.GetEncoding("Shift_JIS"))
                 actionCode = sr.ReadLine
                 speed = sr.ReadLine
                 sr.Close()
@@ -470,13 +465,13 @@ l1:
                 Case "waitpageaction 1", "waitpageactiond 1", "waitcolumnaction 1", "waitcolumnactiond 1" 'dissolve
                     ' These effects use prebuilt pages given the line index as the query string.
                     ' They return early so the document.write below is skipped.
-                    CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\dissolve.htm?" & dan.ToString))
+                    CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\dissolve.htm?" & dan.ToString))
                     Exit Sub
                 Case "waitpageaction 2", "waitpageactiond 2", "waitcolumnaction 2", "waitcolumnactiond 2" 'spring
-                    CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\spring.htm?" & dan.ToString))
+                    CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\spring.htm?" & dan.ToString))
                     Exit Sub
                 Case "waitpageaction 3", "waitpageactiond 3", "waitcolumnaction 3", "waitcolumnactiond 3" 'fadein
-                    CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\fadein.htm?" & dan.ToString))
+                    CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\fadein.htm?" & dan.ToString))
                     Exit Sub
                 Case "waitpageaction 16", "waitpageactiond 16", "waitcolumnaction 16", "waitcolumnactiond 16"
                     'HTML指定
@@ -500,13 +495,13 @@ l1:
                     actionScript = actionScript & "</BODY></HTML>"
 
                 Case "waitpageaction 17", "waitpageactiond 17", "waitcolumnaction 17", "waitcolumnactiond 17" 'dissolve
-                    CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\dissolve_fadeout.htm?" & dan.ToString))
+                    CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\dissolve_fadeout.htm?" & dan.ToString))
                     Exit Sub
                 Case "waitpageaction 18", "waitpageactiond 18", "waitcolumnaction 18", "waitcolumnactiond 18" 'spring
-                    CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\spring_fadeout.htm?" & dan.ToString))
+                    CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\spring_fadeout.htm?" & dan.ToString))
                     Exit Sub
                 Case "waitpageaction 19", "waitpageactiond 19", "waitcolumnaction 19", "waitcolumnactiond 19" 'fadein
-                    CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\fadein_fadeout.htm?" & dan.ToString))
+                    CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\fadein_fadeout.htm?" & dan.ToString))
                     Exit Sub
                 Case "waitpageaction 32", "waitpageactiond 32", "waitcolumnaction 32", "waitcolumnactiond 32" 'wipe
                     'HTML指定
@@ -530,13 +525,13 @@ l1:
                     actionScript = actionScript & "</BODY></HTML>"
 
                 Case "waitpageaction 33", "waitpageactiond 33", "waitcolumnaction 33", "waitcolumnactiond 33" 'dissolve
-                    CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\dissolve_curtain.htm?" & dan.ToString))
+                    CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\dissolve_curtain.htm?" & dan.ToString))
                     Exit Sub
                 Case "waitpageaction 34", "waitpageactiond 34", "waitcolumnaction 34", "waitcolumnactiond 34" 'wipe spring
-                    CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\spring_curtain.htm?" & dan.ToString))
+                    CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\spring_curtain.htm?" & dan.ToString))
                     Exit Sub
                 Case "waitpageaction 35", "waitpageactiond 35", "waitcolumnaction 35", "waitcolumnactiond 35" 'wipe fadein
-                    CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), System.Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\fadein_curtain.htm?" & dan.ToString))
+                    CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Navigate(backslashToslash(homeDir & "\fadein_curtain.htm?" & dan.ToString))
                     Exit Sub
             End Select
         Else
@@ -566,13 +561,13 @@ l1:
             actionScript = actionScript & "</BODY></HTML>"
         End If
 
-        Dim blnk As System.Windows.Forms.WebBrowser
-        blnk = CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser)
+        Dim browser As System.Windows.Forms.WebBrowser
+        browser = CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser)
         ' The whole page is passed inside a single-quoted JavaScript string, which is why every
         ' attribute quote above is written as \'. Any text added to actionScript must not contain
         ' an unescaped single quote or line break. An unmatched action code leaves actionScript
         ' empty, so the browser shows a blank document.
-        blnk.Navigate("javascript:document.open();document.write('" & actionScript & "');document.close();")
+        browser.Navigate("javascript:document.open();document.write('" & actionScript & "');document.close();")
     End Sub
 
     ''' <summary>
@@ -580,8 +575,8 @@ l1:
     ''' tmpImageFile built in browserStart.
     ''' </summary>
     Public Sub drawBmp(ByVal dan As Integer, ByVal bgImageFile As String, ByVal frameClip As Boolean)
-        Dim web_x As Integer = CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Width
-        Dim web_y As Integer = CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Height
+        Dim web_x As Integer = Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString).Width
+        Dim web_y As Integer = Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString).Height
 
         Dim originalImage As Bitmap = GU.BmpFileToBitmap32fit(bgImageFile, False)
         Dim originalGraphics As Graphics
@@ -603,8 +598,8 @@ l1:
         drawBitmap.MakeTransparent(Color.White)
         Try
             savePng(drawBitmap, tmpDir & "\browser" + dan.ToString + ".png")
-        Catch kkk As Exception
-            MsgBox(kkk.Message & vbCrLf & tmpDir & "\browser" + dan.ToString + ".png")
+        Catch ex As Exception
+            MsgBox(ex.Message & vbCrLf & tmpDir & "\browser" + dan.ToString + ".png")
         End Try
         originalGraphics.Dispose()
         drawBitmap.Dispose()
@@ -616,8 +611,8 @@ l1:
     ''' size, not stretched, and black becomes transparent.
     ''' </summary>
     Public Sub drawText(ByVal dan As Integer, ByVal text As String, ByVal font As System.Drawing.Font, ByVal fontVertical As Boolean, ByVal frameClip As Boolean)
-        Dim web_x As Integer = CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Width
-        Dim web_y As Integer = CType(CType(Form1.panelFrame.Controls("lineFrame" & dan.ToString), Windows.Forms.GroupBox).Controls("mesBrowser" & dan.ToString), System.Windows.Forms.WebBrowser).Height
+        Dim web_x As Integer = Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString).Width
+        Dim web_y As Integer = Form1.panelFrame.Controls("lineFrame" & dan.ToString).Controls("mesBrowser" & dan.ToString).Height
 
         Dim originalImage As Bitmap = GU.TextToBitmap32fit(text, font, fontVertical, False)
         Dim originalGraphics As Graphics
@@ -636,8 +631,8 @@ l1:
         drawBitmap.MakeTransparent(Color.Black)
         Try
             savePng(drawBitmap, tmpDir & "\browser" + dan.ToString + ".png")
-        Catch kkk As Exception
-            MsgBox(kkk.Message & vbCrLf & tmpDir & "\browser" + dan.ToString + ".png")
+        Catch ex As Exception
+            MsgBox(ex.Message & vbCrLf & tmpDir & "\browser" + dan.ToString + ".png")
         End Try
         ' The Graphics is disposed before the bitmap it draws on.
         originalGraphics.Dispose()

@@ -51,14 +51,14 @@ Public Class ViewForm
             ' Only eight browsers exist, so danNum must be 1 to 8. Every loop over danNum and
             ' every lookup by name relies on that.
             If da <= icfPanel.danNum - 1 Then
-                DirectCast(Me.Controls("mesBrowser" + da.ToString()), ExWebBrowser).SetBounds( _
+                Me.Controls("mesBrowser" + da.ToString()).SetBounds( _
                     ((Me.Width - browserZoom * GU.moduleDotX) / 2), _
                     browserZoom * (GU.moduleDotY * (1 + ysin)) * da, _
                     browserZoom * GU.moduleDotX, _
                     browserZoom * GU.moduleDotY)
                 DirectCast(Me.Controls("mesBrowser" + da.ToString()), ExWebBrowser).Navigate(homeDir & "\dummy.htm")
-                DirectCast(Me.Controls("mesBrowser" + da.ToString()), ExWebBrowser).Visible = True
-            Else : DirectCast(Me.Controls("mesBrowser" + da.ToString()), ExWebBrowser).Visible = False
+                Me.Controls("mesBrowser" + da.ToString()).Visible = True
+            Else : Me.Controls("mesBrowser" + da.ToString()).Visible = False
             End If
         Next da
 
@@ -111,8 +111,7 @@ Public Class ViewForm
 
     Public Sub browserStart(ByVal dan As Integer)
 
-        Dim browserHeight As Integer = DirectCast(Me.Controls("mesBrowser" + dan.ToString()), WebBrowser).Height
-        Dim browserWidth As Integer = DirectCast(Me.Controls("mesBrowser" + dan.ToString()), WebBrowser).Width
+        Dim browserHeight As Integer = Me.Controls("mesBrowser" + dan.ToString()).Height
 
         Dim actfilesDir As String
         ' One display type keeps the plain actfiles folder, and every other type reads its own
@@ -123,7 +122,7 @@ Public Class ViewForm
             actfilesDir = "./actfiles_" & My.Settings.displayType
         End If
 
-        Dim dest As Object = ""
+        Dim dest As String = ""
 
         If icfPanel.linef(dan) Then
             ' A bmpFile equal to the "inputtext" resource marks a text entry, not an image.
@@ -153,7 +152,6 @@ Public Class ViewForm
             Dim browserImage As String = "./tmp/browser" & dan.ToString() & ".png"
 
             'transition
-            Dim fp As Integer = FreeFile()
             Dim motion As String
             Dim lafStep As String
 
@@ -265,8 +263,8 @@ Public Class ViewForm
     Public Sub drawBmp(ByVal dan As Integer, _
                     ByVal bgImageFile As String, ByVal frameClip As Boolean)
 
-        Dim browserWidth As Integer = DirectCast(Me.Controls("mesBrowser" + dan.ToString()), WebBrowser).Width
-        Dim browserHeight As Integer = DirectCast(Me.Controls("mesBrowser" + dan.ToString()), WebBrowser).Height
+        Dim browserWidth As Integer = Me.Controls("mesBrowser" + dan.ToString()).Width
+        Dim browserHeight As Integer = Me.Controls("mesBrowser" + dan.ToString()).Height
         Dim bgImage As Bitmap = GU.BmpFileToBitmap32fit(bgImageFile, False)
         Dim dest As Bitmap
         If frameClip = True Then
@@ -305,8 +303,8 @@ Public Class ViewForm
                     ByVal font As Font, _
                     ByVal fontVertical As Boolean, ByVal frameClip As Boolean)
 
-        Dim browserWidth As Integer = DirectCast(Me.Controls("mesBrowser" + dan.ToString()), WebBrowser).Width
-        Dim browserHeight As Integer = DirectCast(Me.Controls("mesBrowser" + dan.ToString()), WebBrowser).Height
+        Dim browserWidth As Integer = Me.Controls("mesBrowser" + dan.ToString()).Width
+        Dim browserHeight As Integer = Me.Controls("mesBrowser" + dan.ToString()).Height
         Dim bgImage As Bitmap = GU.TextToBitmap32fit(text, font, fontVertical, False)
         Dim dest As Bitmap
         If frameClip = True Then

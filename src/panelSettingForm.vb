@@ -69,8 +69,8 @@ Public Class panelSettingForm
         GU.moduleDotX = displayDotX
         GU.moduleDotY = 32
         For idx = 0 To 7
-            DirectCast(DirectCast(Form1.panelFrame.Controls("lineFrame" + idx.ToString), GroupBox).Controls("mesBrowser" + idx.ToString), ExWebBrowser).SetBounds(16, 15, GU.moduleDotX, GU.moduleDotY)
-            DirectCast(DirectCast(Form1.panelFrame.Controls("lineFrame" + idx.ToString), GroupBox).Controls("mesBrowser" + idx.ToString), ExWebBrowser).Navigate(homeDir + "\dummy.htm")
+            Form1.panelFrame.Controls("lineFrame" + idx.ToString).Controls("mesBrowser" + idx.ToString).SetBounds(16, 15, GU.moduleDotX, GU.moduleDotY)
+            DirectCast(Form1.panelFrame.Controls("lineFrame" + idx.ToString).Controls("mesBrowser" + idx.ToString), ExWebBrowser).Navigate(homeDir + "\dummy.htm")
         Next
         Form1.mesTextBox.AutoSize = False
         Form1.mesTextBox.SetBounds(0, 0, displayDotX, displayDotY, Windows.Forms.BoundsSpecified.Size)

@@ -80,7 +80,7 @@ Public Class App
     ''' Clicks the preview of line dan.
     ''' </summary>
     Public Shared Sub ClickLine(ByVal dan As Integer)
-        Invoke(Form1, "mesBrowser0_MouseClick1", Form1.panelFrame.Controls("lineFrame" & dan).Controls("mesBrowser" & dan), New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        Invoke(Form1, "mesBrowser_MouseClick", Form1.panelFrame.Controls("lineFrame" & dan).Controls("mesBrowser" & dan), New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
     End Sub
 
     Public Shared Sub TypeText(ByVal text As String)
