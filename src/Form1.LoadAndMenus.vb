@@ -277,7 +277,7 @@ Partial Public Class Form1
 
         'ブラウザコントロールにサイズを設定
 
-        For i = 0 To 7
+        For i = 0 To DANMAX
             ' Each preview sits at (16, 15) in its group box and has the module's dot size, e.g.
             ' 384 x 32 for iPD-011.
             panelFrame.Controls("lineFrame" + i.ToString).Controls("mesBrowser" + i.ToString).SetBounds(16, 15, GU.moduleDotX, GU.moduleDotY)
@@ -327,17 +327,17 @@ Partial Public Class Form1
         LoadBmpFileName()
 
 
-        Dim lf As String() = New String(7) {}
+        Dim lf As String() = New String(DANMAX) {}
         Try
             lf = My.Settings.linefstr.Split(",")
         Catch
-            For i = 0 To 7
+            For i = 0 To DANMAX
                 lf(i) = "0"
             Next
             lf(0) = "1"
         End Try
 
-        For i = 0 To 7
+        For i = 0 To DANMAX
             If lf(i) = "1" Then
                 icfPanel.linef(i) = True
             Else
@@ -350,7 +350,7 @@ Partial Public Class Form1
         editDan = -1
         editPage = 0
 
-        For i = 0 To 7
+        For i = 0 To DANMAX
             editStep(i) = 0
         Next
         mesTextBox.Tag = ""

@@ -93,9 +93,9 @@ Partial Public Class Form1
 
     Public Sub saveMySettings()
         My.Settings.danNum = icfPanel.danNum
-        Dim linefStrs(7) As String
+        Dim linefStrs(DANMAX) As String
         ' Flags are saved as eight "1"/"0" values, comma-separated.
-        For i As Integer = 0 To 7
+        For i As Integer = 0 To DANMAX
             If icfPanel.linef(i) Then
                 linefStrs(i) = "1"
             Else

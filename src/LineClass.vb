@@ -1,15 +1,14 @@
 Public Class LineClass
 
     ''' <summary>
-    ''' Fixed at 50 steps, indices 0 to 49; every loop below hard-codes 49, so resizing this array
-    ''' means changing them too.
+    ''' Fixed at 50 steps, indices 0 to STEPMAX.
     ''' </summary>
-    Public stepmessage(50 - 1) As StepMessageClass
+    Public stepmessage(STEPMAX) As StepMessageClass
     Public stepNum As Integer = 1
 
     Public Sub New()
         Dim i As Integer
-        For i = 0 To 49
+        For i = 0 To STEPMAX
             stepmessage(i) = New StepMessageClass
         Next
     End Sub
@@ -17,7 +16,7 @@ Public Class LineClass
     Public Function Clone() As LineClass
         Clone = New LineClass
         Dim i As Integer
-        For i = 0 To 49
+        For i = 0 To STEPMAX
             ' Each step gets its own Clone rather than a shared reference.
             Clone.stepmessage(i) = stepmessage(i).Clone
         Next
@@ -33,7 +32,7 @@ Public Class LineClass
         If c1.stepNum <> c2.stepNum Then Return False
 
         Dim i As Integer
-        For i = 0 To 49
+        For i = 0 To STEPMAX
             If c1.stepmessage(i) <> c2.stepmessage(i) Then Return False
         Next
 

@@ -1,14 +1,14 @@
 Public Class PageClass
     ''' <summary>
-    ''' Upper bound 7 gives eight messages, indexes 0 to 7, matching every loop here.
+    ''' One message per line, indexes 0 to DANMAX, matching every loop here.
     ''' </summary>
-    Public message(7) As MessageClass
+    Public message(DANMAX) As MessageClass
     Public PageAction As String
 
     Public Sub New()
         Dim i As Integer
 
-        For i = 0 To 7
+        For i = 0 To DANMAX
             message(i) = New MessageClass
         Next
 
@@ -20,7 +20,7 @@ Public Class PageClass
         Dim ret As New PageClass
         Dim i As Integer
 
-        For i = 0 To 7
+        For i = 0 To DANMAX
             ret.message(i) = Me.message(i).Clone
         Next
 
@@ -46,7 +46,7 @@ Public Class PageClass
             Return False
         End If
 
-        For i = 0 To 7
+        For i = 0 To DANMAX
             If c1.message(i) <> c2.message(i) Then
                 Return False
             End If

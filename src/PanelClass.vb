@@ -4,23 +4,23 @@
 ''' </summary>
 Public Class PanelClass
 
-    Public page(49) As PageClass
+    Public page(PAGEMAX) As PageClass
     Public pageNum As Integer
-    Public line(7) As LineClass
+    Public line(DANMAX) As LineClass
     ''' <summary>
     ''' Chooses per line whether it shows its own steps (True) or the current page's message for
     ''' that line (False).
     ''' </summary>
-    Public linef(7) As Boolean 'True=LINE False=PAGE
+    Public linef(DANMAX) As Boolean 'True=LINE False=PAGE
     Public danNum As Integer
 
     Public Sub New()
-        For i As Integer = 0 To 49
+        For i As Integer = 0 To PAGEMAX
             page(i) = New PageClass
         Next i
         ' pageNum is a count from 1 to 50, while editPage indexes from 0.
         pageNum = 1
-        For i As Integer = 0 To 7
+        For i As Integer = 0 To DANMAX
             line(i) = New LineClass
             linef(i) = True
         Next i
@@ -34,11 +34,11 @@ Public Class PanelClass
     Public Overloads Function Clone() As PanelClass
         Dim cl As New PanelClass
 
-        For i As Integer = 0 To 49
+        For i As Integer = 0 To PAGEMAX
             cl.page(i) = page(i).Clone
         Next i
         cl.pageNum = pageNum
-        For i As Integer = 0 To 7
+        For i As Integer = 0 To DANMAX
             cl.line(i) = line(i).Clone
             cl.linef(i) = linef(i)
         Next i
@@ -55,11 +55,11 @@ Public Class PanelClass
         If c1 Is c2 Then Return (True)
         If c1 Is Nothing OrElse c2 Is Nothing Then Return (False)
 
-        For i As Integer = 0 To 49
+        For i As Integer = 0 To PAGEMAX
             If c1.page(i) <> c2.page(i) Then Return (False)
         Next
         If c1.pageNum <> c2.pageNum Then Return (False)
-        For i As Integer = 0 To 7
+        For i As Integer = 0 To DANMAX
             If c1.line(i) <> c2.line(i) Then Return (False)
             If c1.linef(i) <> c2.linef(i) Then Return (False)
         Next i
@@ -82,7 +82,7 @@ Public Class PanelClass
         Form1.panelFrame.SetBounds(7, 21, 709, 448 - 53 * (7 - (danNum - 1)))
 
         ' Controls lineFrame0 to lineFrame7 must exist; only the first danNum are shown.
-        For i As Integer = 0 To 7
+        For i As Integer = 0 To DANMAX
             If i < danNum Then
                 Form1.panelFrame.Controls("lineFrame" & i.ToString).Visible = True
             Else
@@ -113,7 +113,7 @@ Public Class PanelClass
     Public Sub display()
         mesTextBoxSaveLoad()
 
-        For i As Integer = 0 To 7
+        For i As Integer = 0 To DANMAX
             If i = editDan Then
                 Form1.panelFrame.Controls("lineFrame" & i.ToString).BackColor = Color.LightSkyBlue
             Else

@@ -47,7 +47,7 @@ Public Class ViewForm
         ' Bounds must be set before browserStartSync, because drawBmp and drawText size their
         ' images from the browser height.
         Dim da As Integer
-        For da = 0 To 7
+        For da = 0 To DANMAX
             ' Only eight browsers exist, so danNum must be 1 to 8. Every loop over danNum and
             ' every lookup by name relies on that.
             If da <= icfPanel.danNum - 1 Then

@@ -5,7 +5,7 @@ Public Class panelSettingForm
         ' Setting the index raises linesCombo_SelectedIndexChanged, which resizes the form, so the
         ' hiding and Height below must come after it.
         linesCombo.SelectedIndex = 0
-        For idx = 0 To 7
+        For idx = 0 To DANMAX
             DirectCast(scrollFrame.Controls("lineCheck" + idx.ToString), CheckBox).Checked = True
         Next
         dansuuFrame.Visible = False
@@ -16,7 +16,7 @@ Public Class panelSettingForm
     Private Sub linesCombo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles linesCombo.SelectedIndexChanged
         Dim idx As Integer
         scrollFrame.Size = New Drawing.Size(122, 60 + 30 * linesCombo.SelectedIndex)
-        For idx = 0 To 7
+        For idx = 0 To DANMAX
             If idx > linesCombo.SelectedIndex Then
                 scrollFrame.Controls("lineCheck" + idx.ToString).Visible = False
             Else
@@ -59,7 +59,7 @@ Public Class panelSettingForm
         LoadBmpFileName()
         icfPanel.danNum = 1
         Dim idx As Integer
-        For idx = 0 To 7
+        For idx = 0 To DANMAX
             icfPanel.linef(idx) = True
         Next
         Me.Close()
@@ -68,7 +68,7 @@ Public Class panelSettingForm
         GU.moduleName = "GU" & displayDotX.ToString & "X32"
         GU.moduleDotX = displayDotX
         GU.moduleDotY = 32
-        For idx = 0 To 7
+        For idx = 0 To DANMAX
             Form1.panelFrame.Controls("lineFrame" + idx.ToString).Controls("mesBrowser" + idx.ToString).SetBounds(16, 15, GU.moduleDotX, GU.moduleDotY)
             DirectCast(Form1.panelFrame.Controls("lineFrame" + idx.ToString).Controls("mesBrowser" + idx.ToString), ExWebBrowser).Navigate(homeDir + "\dummy.htm")
         Next
