@@ -64,17 +64,17 @@ Public Class CommSettingForm
             Me.Size = New Size(1085, 361)
             OkButton.Location = New Point(1013, 33)
             'タイトル
-            Dim tit() As String = { _
+            Dim titles() As String = { _
             My.Resources.ResourceManager.GetString("panelname"), _
             My.Resources.ResourceManager.GetString("direction"), _
             "I/F", "IpAdd/COM", "TcpPort/Setting", _
             "G1", "G2", "G3", "G4", "G5", "G6", "G7", "G8", "G9", "G10"}
             '横の幅
-            Dim W() As Integer = {160, 40, 60, 100, 100, 40, 40, 40, 40, 40, 40, 40, 40, 40, 40}
+            Dim widths() As Integer = {160, 40, 60, 100, 100, 40, 40, 40, 40, 40, 40, 40, 40, 40, 40}
             '項目数
-            Dim cEnd As Integer = UBound(W)
-            ' cEnd is UBound(W) = 14, giving 15 columns. tit and W must keep the same length and
-            ' the same order as the saved fields.
+            Dim cEnd As Integer = UBound(widths)
+            ' cEnd is UBound(widths) = 14, giving 15 columns. titles and widths must keep the same
+            ' length and the same order as the saved fields.
             Dim c As Integer, r As Integer
 
             'ComboBox設定
@@ -102,21 +102,21 @@ Public Class CommSettingForm
                     For c = 0 To cEnd
                         Select Case c
                             Case 1 'ComboBox縦横指定
-                                directionColumn.HeaderText = tit(c)
+                                directionColumn.HeaderText = titles(c)
                                 .Columns.Add(directionColumn)
                             Case 2 'ComboBox tcp/com指定
-                                IFColumn.HeaderText = tit(c)
+                                IFColumn.HeaderText = titles(c)
                                 .Columns.Add(IFColumn)
                             ' Columns 5 to 14 take chColumn(0) to chColumn(9).
                             Case 5, 6, 7, 8, 9, 10, 11, 12, 13, 14 'Checkbox
-                                chColumn(c - 5).HeaderText = tit(c)
+                                chColumn(c - 5).HeaderText = titles(c)
                                 .Columns.Add(chColumn(c - 5))
                             Case Else
-                                .Columns.Add("col" & c.ToString, tit(c))
+                                .Columns.Add("col" & c.ToString, titles(c))
                         End Select
                         ' Columns are added in order after Clear, so Columns(c) is the one just
                         ' added.
-                        .Columns(c).Width = W(c)
+                        .Columns(c).Width = widths(c)
                     Next
                 End With
 
@@ -125,19 +125,19 @@ Public Class CommSettingForm
                     Dim tmp As String = My.Settings.commList
                     ' Rows are separated by CRLF and fields by ";", in column order: name,
                     ' direction, I/F, address or COM port, TCP port or setting, then G1 to G10.
-                    Dim krr() As String = Split(tmp, vbCrLf)
-                    For r = 0 To UBound(krr)
-                        Dim brr() As String = Split(krr(r), ";")
+                    Dim lines() As String = Split(tmp, vbCrLf)
+                    For r = 0 To UBound(lines)
+                        Dim fields() As String = Split(lines(r), ";")
                         ' Pads a short line to 15 fields, or cuts a long one, so every cell index
                         ' below exists. Padded fields are Nothing.
-                        ReDim Preserve brr(cEnd)
+                        ReDim Preserve fields(cEnd)
                         Dim row As DataGridViewRow = New DataGridViewRow()
                         row.CreateCells(CommList)
 
-                        For c = 0 To UBound(brr)
+                        For c = 0 To UBound(fields)
                             If c >= 5 And c <= 14 Then
                                 Try
-                                    Select Case brr(c)
+                                    Select Case fields(c)
                                         Case "True"
                                             row.Cells(c).Value = True
                                         Case "False"
@@ -149,7 +149,7 @@ Public Class CommSettingForm
                                     row.Cells(c).Value = False
                                 End Try
                             Else
-                                row.Cells(c).Value = brr(c)
+                                row.Cells(c).Value = fields(c)
                             End If
                         Next
 
@@ -219,13 +219,13 @@ Public Class CommSettingForm
 
             'グリッドリスト収集
             'パネル名とIP/IFで規定
-            Dim clmn(CommList.RowCount - 2) As String
+            Dim lines(CommList.RowCount - 2) As String
             Dim n As Integer = 0
             Dim r As Integer = 0
             Dim c As Integer
             ' RowCount includes the blank new-row line at the bottom, so only RowCount - 1 rows
             ' are read. For example, 4 grid rows means 3 panels, indices 0 to 2. With only the new
-            ' row, clmn is empty and this loop never runs.
+            ' row, lines is empty and this loop never runs.
             For r = 0 To (CommList.RowCount - 2)
                 ' Rows with an empty or Nothing name are left out of the saved list, because
                 ' Nothing compares equal to "" in this late-bound comparison.
@@ -254,7 +254,7 @@ Public Class CommSettingForm
                     Next
                     ' Drops the trailing ";" so each line has exactly one field per column, 15 in
                     ' all.
-                    clmn(n) = l.Substring(0, l.Length - 1)
+                    lines(n) = l.Substring(0, l.Length - 1)
                     n = n + 1
                 End If
             Next
@@ -262,8 +262,8 @@ Public Class CommSettingForm
             'あればアレイに入れる
             If n >= 1 Then
                 ' Shrinks the array to the n rows kept, so skipped rows leave no empty lines.
-                ReDim Preserve clmn(n - 1)
-                My.Settings.commList = String.Join(vbCrLf, clmn)
+                ReDim Preserve lines(n - 1)
+                My.Settings.commList = String.Join(vbCrLf, lines)
             Else
                 My.Settings.commList = ""
             End If
@@ -310,7 +310,7 @@ Public Class CommSettingForm
 
             'csvに書き込む
             Dim csvLine As String
-            Dim clmn(CommList.RowCount - 2) As String
+            Dim lines(CommList.RowCount - 2) As String
             Dim r As Integer = 0
             Dim c As Integer
             For r = 0 To (CommList.RowCount - 2)
@@ -336,9 +336,9 @@ Public Class CommSettingForm
                     End If
                 Next
                 ' A row without a name adds no line, as OK leaves it out too.
-                If l <> "" Then clmn(r) = l.Substring(0, l.Length - 1)
+                If l <> "" Then lines(r) = l.Substring(0, l.Length - 1)
             Next
-            csvLine = String.Join(vbCrLf, clmn.Where(Function(x) x IsNot Nothing))
+            csvLine = String.Join(vbCrLf, lines.Where(Function(x) x IsNot Nothing))
             'マウスがドラッグされた位置にあるカラムを調べる
             Dim dgv As DataGridView = DirectCast(sender, DataGridView)
             ' The export drag starts only on empty grid area, so Shift-clicks on cells still
@@ -364,7 +364,7 @@ Public Class CommSettingForm
 
             'csvに書き込む
             Dim csvLine As String
-            Dim clmn(CommList.RowCount - 2) As String
+            Dim lines(CommList.RowCount - 2) As String
             Dim r As Integer = 0
             Dim c As Integer
             For r = 0 To (CommList.RowCount - 2)
@@ -390,9 +390,9 @@ Public Class CommSettingForm
                     End If
                 Next
                 ' A row without a name adds no line, as OK leaves it out too.
-                If l <> "" Then clmn(r) = l.Substring(0, l.Length - 1)
+                If l <> "" Then lines(r) = l.Substring(0, l.Length - 1)
             Next
-            csvLine = String.Join(vbCrLf, clmn.Where(Function(x) x IsNot Nothing))
+            csvLine = String.Join(vbCrLf, lines.Where(Function(x) x IsNot Nothing))
 
             Dim data As DataObject = New DataObject
             Dim tmp As String = tmpDir & "\zalteVanCommList.itl"
@@ -436,19 +436,19 @@ Public Class CommSettingForm
         ' Imported rows are appended after the existing ones with no duplicate check. Lines are
         ' not padded here: a short line leaves trailing cells empty, and one with more than 15
         ' fields throws. An empty line still adds a row.
-        Dim krr() As String = Split(s, vbCrLf)
+        Dim lines() As String = Split(s, vbCrLf)
         Dim r As Integer
         Dim c As Integer
-        For r = 0 To UBound(krr)
-            Dim brr() As String = Split(krr(r), ";")
+        For r = 0 To UBound(lines)
+            Dim fields() As String = Split(lines(r), ";")
             Dim row As DataGridViewRow = New DataGridViewRow()
             row.CreateCells(CommList)
-            For c = 0 To UBound(brr)
+            For c = 0 To UBound(fields)
                 If c >= 5 And c <= 14 Then
                     Try
                         ' Only the exact text "True" checks the box; anything else, "false"
                         ' included, leaves it unchecked.
-                        Select Case brr(c)
+                        Select Case fields(c)
                             Case "True"
                                 row.Cells(c).Value = True
                             Case "False"
@@ -460,7 +460,7 @@ Public Class CommSettingForm
                         row.Cells(c).Value = False
                     End Try
                 Else
-                    row.Cells(c).Value = brr(c)
+                    row.Cells(c).Value = fields(c)
                 End If
             Next
             CommList.Rows.Add(row)

@@ -47,7 +47,7 @@ Partial Friend Class GU3000N
         ifOut(d)
     End Sub
     'コンパイル済みコードをFROMの先頭（画像領域の下）に書き込む
-    Public Sub rewiteOnly()
+    Public Sub rewriteOnly()
         Dim m(codeLen - 1) As Byte
         binaryCode(m)
         printBmpFrom(0, codeLen, m)

@@ -607,7 +607,7 @@ Partial Friend Class GU3000N
 
     End Sub
     ' 国際スイッチ
-    Public Sub internatinal(ByRef fontSet As Integer)
+    Public Sub international(ByRef fontSet As Integer)
         Dim buf(2) As Byte
         buf(0) = &H1B                ' 27
         buf(1) = &H52

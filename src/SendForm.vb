@@ -15,7 +15,7 @@ Public Class SendForm
     ''' True only while a dropped START.DAT is being sent. In that case send reads the start data
     ''' straight from startDatPath instead of building it.
     ''' </summary>
-    Dim startff As Boolean
+    Dim startDatDropped As Boolean
     Dim startDatPath As String
     Dim MUniButton() As Button
     Dim MUniOnButton() As Button
@@ -23,8 +23,8 @@ Public Class SendForm
 
 #Region "FormLoad"
     Private Sub SendForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim tmp, tmp1, commList(), tmp2() As String
-        Dim ii, i, commNum As Integer
+        Dim commList(), fields() As String
+        Dim i, commNum As Integer
         Dim groupName() As String
         Dim str As String
         Dim size As Size
@@ -68,8 +68,8 @@ Public Class SendForm
                 ' Entry fields as used in this form: 0 = button caption, 1 = direction, 2 =
                 ' interface mode, 3 and 4 = interface parameters, 5 to 14 = group 0 to 9
                 ' membership ("True"), 16 = RSS marker.
-                tmp2 = Split(commList(commNum), ";")
-                MUniButton(commNum).Text = tmp2(0)
+                fields = Split(commList(commNum), ";")
+                MUniButton(commNum).Text = fields(0)
                 AddHandler MUniButton(commNum).Click, AddressOf Me.UniButton_Click
                 MUniButton(commNum).AllowDrop = True
                 AddHandler MUniButton(commNum).DragEnter, AddressOf Me.UniButton_DragEnter
@@ -104,8 +104,7 @@ Public Class SendForm
             Next
 
             'グループごと送信用のコントロール配置
-            tmp = My.Settings.groupName
-            groupName = Split(tmp, ";")
+            groupName = Split(My.Settings.groupName, ";")
             ' Name i goes to ButtonG<i>, OnButtonG<i> and OffButtonG<i>. Controls(key) returns
             ' Nothing for a name that does not exist, so only ten names (0 to 9) have buttons. An
             ' empty name hides that group's three buttons.
@@ -148,12 +147,12 @@ Public Class SendForm
         ' that leading character does not change the result.
         Dim commList() As String = str.Split(CType(vbNewLine, Char))
         Dim data As String = commList(index)
-        Dim tmp() As String
-        tmp = data.Split(";")
+        Dim fields() As String
+        fields = data.Split(";")
         Try
             ' "-" in field 16 means not RSS. An entry with fewer than 17 fields makes the index
             ' throw, and the Catch treats it as not RSS.
-            If tmp(16) = "-" Then
+            If fields(16) = "-" Then
                 isRss = False
             Else
                 isRss = True
@@ -177,8 +176,8 @@ Public Class SendForm
     'ユニパネル以外のボタン押下時
     Private Sub PushButton(ByVal buttonName As String)
 
-        Dim commList(), tmp As String
-        Dim id, i, dispNum, errorIndex As Integer
+        Dim commList() As String
+        Dim id, dispNum, errorIndex As Integer
         Dim param(), unicastParam() As String
 
         ' -1 means no panel has failed. Otherwise it holds the index of the last row that failed.
@@ -231,7 +230,7 @@ Public Class SendForm
             Case "ButtonG0", "ButtonG1", "ButtonG2", "ButtonG3", "ButtonG4", "ButtonG5", "ButtonG6", "ButtonG7", "ButtonG8", "ButtonG9"                  'グループごと送信
                 ' "ButtonG" is 7 characters, so Substring(7) of "ButtonG3" gives "3", which is
                 ' converted to the Integer 3.
-                dispNum = buttonName.ToString.Substring(7)
+                dispNum = buttonName.Substring(7)
                 GGroupBox.Controls("ButtonG" + CStr(dispNum)).BackColor = Color.LightPink
 
                 Me.Refresh()
@@ -286,7 +285,7 @@ Public Class SendForm
 
             Case Else                               '個別送信
                 ' Substring(6) strips "Button", so "Button12" becomes row 12.
-                id = buttonName.ToString.Substring(6)
+                id = buttonName.Substring(6)
                 MUniButton(id).BackColor = Color.LightPink
                 Me.Refresh()
 
@@ -374,15 +373,15 @@ Public Class SendForm
         MCB.moduleDotX = displayDotX
 
         '通信設定
-        MCB.ifMode = CStr(ifMode.ToString.ToUpper)
+        MCB.ifMode = ifMode.ToUpper
         Select Case ifMode.ToUpper
             Case "TCP", "LAN"
-                MCB.ipAddress = CStr(ifParam1)
+                MCB.ipAddress = ifParam1
                 ' CInt throws if the port text is not numeric.
                 MCB.tcpPort = CInt(ifParam2)
             Case "COM"
-                MCB.commPort = CStr(ifParam1)
-                MCB.commSettings = CStr(ifParam2)
+                MCB.commPort = ifParam1
+                MCB.commSettings = ifParam2
         End Select
         MCB.moduleAdd = ""
 
@@ -396,7 +395,7 @@ Public Class SendForm
             progress = 5
             Application.DoEvents()
 
-            If startff Then
+            If startDatDropped Then
                 ' The buffer spans indices 0 to 16777216 (16,777,217 bytes). ReDim Preserve then
                 ' trims it to the file's length, so a 4,000-byte file ends up as indices 0 to
                 ' 3999.
@@ -671,14 +670,14 @@ Public Class SendForm
         MCB.moduleDotX = displayDotX
 
         '通信設定
-        MCB.ifMode = CStr(ifMode.ToString.ToUpper)
+        MCB.ifMode = ifMode.ToUpper
         Select Case ifMode.ToUpper
             Case "TCP", "LAN"
-                MCB.ipAddress = CStr(ifParam1)
+                MCB.ipAddress = ifParam1
                 MCB.tcpPort = CInt(ifParam2)
             Case "COM"
-                MCB.commPort = CStr(ifParam1)
-                MCB.commSettings = CStr(ifParam2)
+                MCB.commPort = ifParam1
+                MCB.commSettings = ifParam2
         End Select
         MCB.moduleAdd = ""
 
@@ -723,7 +722,7 @@ Public Class SendForm
                 Dim filename As String = IO.Path.GetFileName(fullPath(0).ToUpper)
                 ' A file named START.DAT is accepted in any letter case and whatever the extension
                 ' check above decided.
-                If String.Compare(IO.Path.GetFileName(fullPath(0).ToUpper), "START.DAT") = 0 Then e.Effect = DragDropEffects.Copy
+                If String.Compare(filename, "START.DAT") = 0 Then e.Effect = DragDropEffects.Copy
 
             End If
         End If
@@ -750,21 +749,21 @@ Public Class SendForm
 
                         ' Keeps the form open after this send. PushButton resets dropf itself.
                         dropf = True
-                        startff = False
+                        startDatDropped = False
                         startDatPath = fullPath(0)
                         PushButton(sender.name)
                         popData()
                 End Select
 
                 Dim filename As String = IO.Path.GetFileName(fullPath(0).ToUpper)
-                If String.Compare(IO.Path.GetFileName(fullPath(0).ToUpper), "START.DAT") = 0 Then
+                If String.Compare(filename, "START.DAT") = 0 Then
                     dropf = True
-                    startff = True
+                    startDatDropped = True
                     startDatPath = fullPath(0)
                     PushButton(sender.name)
                     ' Cleared right after the send so that later clicks build start data from the
                     ' project again.
-                    startff = False
+                    startDatDropped = False
                 End If
             End If
         End If

@@ -19,8 +19,6 @@ Public Class bannerForm
             Me.VersionLabel.Text = Me.VersionLabel.Text & " STEP+"
         End If
 
-        Dim culture As String
-        culture = ""
         ' Overrides the designer's 2000 ms; switching Enabled off and back on restarts the count,
         ' so the banner stays three seconds from load.
         Me.Timer1.Interval = 3000

@@ -1667,12 +1667,12 @@ Partial Module codeModule
             End If
             '登録**************************
             GU.moduleAdd = dan
-            ' The image banks are written after rewiteOnly and before userModeOut, with dummy
+            ' The image banks are written after rewriteOnly and before userModeOut, with dummy
             ' reads between the steps in the order shown.
             GU.userModeIn()
             GU.writeMemorySw(19, 0)
             GU.dummyRead()
-            GU.rewiteOnly()
+            GU.rewriteOnly()
             GU.dummyRead()
             ' Image data goes out in 65536-byte banks, FROM1 to FROM4. Each bank before the last
             ' is written in full and the last gets the remainder. For example, 150000 bytes fill
