@@ -54,9 +54,7 @@ Partial Class GU3000N
     Public Function TextToBitmapFrame(
         ByVal text As String, ByVal font As Font, ByVal fontVertical As Boolean, ByVal invertf As Boolean) _
    As Bitmap
-        Dim b As Bitmap = TextToBitmap(text, font, fontVertical, CommonModule.GU.moduleDotX, CommonModule.GU.moduleDotY, invertf)
-
-        Return b
+        Return TextToBitmap(text, font, fontVertical, CommonModule.GU.moduleDotX, CommonModule.GU.moduleDotY, invertf)
     End Function
 
     '横32ドットで割り切れる最小幅の画像を生成する
@@ -68,8 +66,7 @@ Partial Class GU3000N
         Dim grp As Graphics = Graphics.FromImage(img)
 
         Dim sf As New StringFormat
-        Dim w As Integer
-        Dim h As Integer
+        Dim textLength As Integer
         Dim b As Bitmap
 
         Dim LayoutSize As Integer = &H10000  'GDIのキャンバスの上限 65536？ 透かし文字列の幅取得には大きめの値でないと文字長がおかしな値となる
@@ -77,16 +74,14 @@ Partial Class GU3000N
         If fontVertical = True Then
             sf.FormatFlags = StringFormatFlags.DirectionVertical Or StringFormatFlags.MeasureTrailingSpaces
             grp.RotateTransform(270!)
-            w = grp.MeasureString(text, font, LayoutSize, sf).Width
-            h = grp.MeasureString(text, font, LayoutSize, sf).Height
+            textLength = grp.MeasureString(text, font, LayoutSize, sf).Height
         Else
             sf.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
-            w = grp.MeasureString(text, font, LayoutSize, sf).Height
-            h = grp.MeasureString(text, font, LayoutSize, sf).Width
+            textLength = grp.MeasureString(text, font, LayoutSize, sf).Width
         End If
-        ' The width rounds h up to a multiple of 32. For example, h=40 gives 64, h=32 gives 32 and
-        ' h=0 gives 32.
-        b = TextToBitmap(text, font, fontVertical, 32 * ((h - 1) \ 32 + 1), CommonModule.GU.moduleDotY, invertf)
+        ' The width rounds textLength up to a multiple of 32. For example, 40 gives 64, 32 gives
+        ' 32 and 0 gives 32.
+        b = TextToBitmap(text, font, fontVertical, 32 * ((textLength - 1) \ 32 + 1), CommonModule.GU.moduleDotY, invertf)
         img.Dispose()
         grp.Dispose()
         sf.Dispose()

@@ -10,16 +10,10 @@ Partial Module codeModule
     Function loopDatMake() As Byte()
         Dim output() As Byte
         ReDim output(10000000)
-        Dim cou As Long
         Dim total As Long
         Dim data As Byte
         Dim short1 As Integer
         total = 0
-        Dim linefAll As Boolean = True
-        For cou = 0 To icfPanel.danNum - 1
-            If icfPanel.linef(cou) = False Then linefAll = False
-
-        Next
 
         data = 0
         output(total) = data
