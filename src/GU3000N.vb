@@ -306,7 +306,7 @@ Partial Friend Class GU3000N
     '-------------------------------------
     Public Function ifOut(ByRef data() As Byte) As Boolean
         Dim i As Long
-        Dim dout As Byte
+        Dim check As Byte
         Try
 
             ' バイナリデータを送信
@@ -327,14 +327,14 @@ Partial Friend Class GU3000N
                         BufP = BufP + UBound(data) + 1
                 End Select
             Else
-                Dim OutStr() As Object
-                Dim OutStri As Byte()
-                Dim Outstrp As Integer
+                Dim frameData() As Object
+                Dim frame As Byte()
+                Dim frameLen As Integer
                 Dim start As Integer
                 Dim datalen As Integer
                 Dim chcount As Integer
-                ReDim OutStr(255)
-                ReDim OutStri(255)
+                ReDim frameData(255)
+                ReDim frame(255)
 
                 datalen = UBound(data) + 1
                 ' With an address set, data goes out in frames of at most 128 data bytes: STX 02,
@@ -343,46 +343,46 @@ Partial Friend Class GU3000N
                 ' and 44 bytes.
                 For start = 0 To datalen - 1 Step 128
 
-                    OutStri(0) = &H2
+                    frame(0) = &H2
                     ' moduleAdd must convert to a number from 0 to 255. Any other value throws,
                     ' the Catch below turns that into False, and no frame is sent.
-                    OutStri(1) = CByte(moduleAdd)
-                    Outstrp = 2
+                    frame(1) = CByte(moduleAdd)
+                    frameLen = 2
                     For chcount = 0 To 127
                         If start + chcount >= datalen Then
                             Exit For
                         End If
-                        OutStr(chcount) = data(start + chcount)
+                        frameData(chcount) = data(start + chcount)
                     Next
-                    OutStri(Outstrp) = CByte(chcount)
-                    Outstrp = Outstrp + 1
+                    frame(frameLen) = CByte(chcount)
+                    frameLen = frameLen + 1
 
                     For i = 0 To chcount - 1
-                        OutStri(Outstrp) = OutStr(i)
-                        Outstrp = Outstrp + 1
+                        frame(frameLen) = frameData(i)
+                        frameLen = frameLen + 1
                     Next
-                    OutStri(Outstrp) = &H3
+                    frame(frameLen) = &H3
 
-                    Outstrp = Outstrp + 1
+                    frameLen = frameLen + 1
                     ' The check byte is the XOR of every byte before it, from STX through ETX.
-                    dout = 0
-                    For i = 0 To Outstrp - 1
-                        dout = dout Xor OutStri(i)
+                    check = 0
+                    For i = 0 To frameLen - 1
+                        check = check Xor frame(i)
                     Next i
-                    OutStri(Outstrp) = dout
-                    Outstrp = Outstrp + 1
+                    frame(frameLen) = check
+                    frameLen = frameLen + 1
                     Select Case ifMode
                         Case "COM"
-                            serialPort.Write(OutStri, 0, Outstrp)
+                            serialPort.Write(frame, 0, frameLen)
                         Case "LAN", "TCP"
-                            objNetStream.Write(OutStri, 0, Outstrp)
+                            objNetStream.Write(frame, 0, frameLen)
                         Case "UDP"
-                            objUdpClient.Send(OutStri, Outstrp, ipAddress, tcpPort)
+                            objUdpClient.Send(frame, frameLen, ipAddress, tcpPort)
                         Case "BUF"
-                            For i = 0 To Outstrp - 1
-                                sbuf(BufP + i) = OutStri(i)
+                            For i = 0 To frameLen - 1
+                                sbuf(BufP + i) = frame(i)
                             Next
-                            BufP = BufP + Outstrp
+                            BufP = BufP + frameLen
                     End Select
                     System.Windows.Forms.Application.DoEvents()
                 Next
