@@ -28,7 +28,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub stepMoverightCommand_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles stepMoveRightCommand.Click
+    Private Sub stepMoveRightCommand_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles stepMoveRightCommand.Click
         If editStep(editDan) < icfPanel.line(editDan).stepNum - 1 Then
             editStep(editDan) += 1
             icfPanel.display()

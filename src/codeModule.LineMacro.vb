@@ -22,7 +22,6 @@ Partial Module codeModule
         For i = 0 To icfPanel.line(dan).stepNum - 1
             If actConvert(icfPanel.line(dan).stepmessage(i).stepAction) = 0 Then
                 actConvert(icfPanel.line(dan).stepmessage(i).stepAction) = actNum
-                Dim fileNum As Integer = FreeFile()
                 ' In each .laf file the first line is the action line and the second is the speed
                 ' line. Every later line becomes one Data line of the colour table. The file is
                 ' read as Shift_JIS.
@@ -76,22 +75,22 @@ Partial Module codeModule
             Else                                    '{INPUTTEXT}だったら
                 Dim mText As String = icfPanel.line(dan).stepmessage(i).text
                 If mText = "" Then mText = " "
-                Dim fontVertIcal As Boolean
+                Dim fontVertical As Boolean
                 ' "V" forces vertical text and "H" horizontal. Any other value keeps each step's
                 ' fontVertical.
                 Select Case direction
                     Case "V"                      'カラム？
-                        fontVertIcal = True
+                        fontVertical = True
                     Case "H"
-                        fontVertIcal = False
+                        fontVertical = False
                     Case Else
-                        fontVertIcal = icfPanel.line(dan).stepmessage(i).fontVertical
+                        fontVertical = icfPanel.line(dan).stepmessage(i).fontVertical
                 End Select
                 If LCase(Left(actionLine(actConvert(icfPanel.line(dan).stepmessage(i).stepAction)), 4)) = "wait" Then     'Static text ?
-                    bmpFrom = GU.bitmapToBmpH(GU.TextToBitmapFrame(mText, icfPanel.line(dan).stepmessage(i).font, fontVertIcal, False), GU.moduleDotX, GU.moduleDotY)     '１色ずつスクロール
+                    bmpFrom = GU.bitmapToBmpH(GU.TextToBitmapFrame(mText, icfPanel.line(dan).stepmessage(i).font, fontVertical, False), GU.moduleDotX, GU.moduleDotY)     '１色ずつスクロール
                     stepDotX = GU.moduleDotX
                 Else
-                    mImage = GU.TextToBitmap32fit(mText, icfPanel.line(dan).stepmessage(i).font, fontVertIcal, False)
+                    mImage = GU.TextToBitmap32fit(mText, icfPanel.line(dan).stepmessage(i).font, fontVertical, False)
                     stepDotX = mImage.Width
                     bmpFrom = GU.bitmapToBmpH(mImage, mImage.Width, mImage.Height)      '24ビットカラーを3残し以外0にする。
                 End If

@@ -28,7 +28,7 @@ Public Class panelSettingForm
         Application.DoEvents()
     End Sub
 
-    Private Sub okCommandButton_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles okCommandButton.Click
+    Private Sub okCommandButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles okCommandButton.Click
         My.Settings.displayType = deviceCombo.Text
         Select Case My.Settings.displayType
             ' Any other model text leaves displayDotX and displayDotY unchanged, though the
