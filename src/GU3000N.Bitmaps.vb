@@ -151,7 +151,7 @@ Partial Friend Class GU3000N
         ReDim bmp2D(1600000)
 
 
-        On Error GoTo Error_Renamed
+        On Error GoTo ReadError
         bmpPolar = 0
         Dim UseReverseBmp As Byte = 1
 
@@ -161,7 +161,7 @@ Partial Friend Class GU3000N
         ' This accepts any name containing .bmp anywhere, unlike the suffix test in checkBmpFile.
         If InStr(Bmpfile, ".bmp") = 0 Then
             MsgBox("Not BMP File!")
-            GoTo Error_Renamed
+            GoTo ReadError
         End If
 
         Dim imgfile As New System.IO.FileStream(Bmpfile, IO.FileMode.Open, IO.FileAccess.Read)
@@ -180,7 +180,7 @@ Partial Friend Class GU3000N
         DataType = data(29) * 256 + data(28) 'DataTypeは１以外選択不可
 
         If DataType <> 1 Then
-            GoTo Error_Renamed
+            GoTo ReadError
         End If
 
         ' With x1 and y1 equal to the full size, the two block loops below run once. x1 is also
@@ -197,7 +197,7 @@ Partial Friend Class GU3000N
                     ' header and two 4-byte palette entries. Int(x / 4) * 4 + (x Mod 4) is just x.
                     ' For resX = 128 and resY = 32 the row stride is 16, so y = 0, x = 0 reads
                     ' byte 31 * 16 + 62 = 558.
-                    b8byte(y * (resX / 8) + x) = data((resY - 1 - y) * Int((resX + 31) / 32) * 4 + Int(x / 4) * 4 + (x Mod 4) + 62)
+                    b8byte(y * (resX / 8) + x) = data((resY - 1 - y) * Int((resX + 31) / 32) * 4 + Int(x / 4) * 4 + (x Mod 4) + PAT_OFFSET)
                     '資料によればbmpは下から上に書く、また横方向は4バイトのワードになっている問題がある
                     F = &H80
                     For F2 = 0 To 7
@@ -319,13 +319,13 @@ Partial Friend Class GU3000N
             Next
         Else
             MsgBox("File size 0 error!")
-            GoTo Error_Renamed
+            GoTo ReadError
         End If
 
         readBmpFile = True
         Exit Function
 
-Error_Renamed:
+ReadError:
         readBmpFile = False
     End Function
 
@@ -334,7 +334,7 @@ Error_Renamed:
         ' xsize and ysize are written before the checks, so they hold the header values even when
         ' this returns False.
         Dim DataType As Object
-        On Error GoTo Error_Renamed
+        On Error GoTo ReadError
         Bmpfile = LCase(Bmpfile)
 
         '拡張子チェック
@@ -368,7 +368,7 @@ Error_Renamed:
 
         Return True
 ' Any I/O or index error ends here with no message.
-Error_Renamed:
+ReadError:
 
         checkBmpFile = False
     End Function
@@ -399,7 +399,7 @@ Error_Renamed:
         Dim Address As Integer
         Dim DataType As Object
 
-        On Error GoTo Error_Renamed
+        On Error GoTo ReadError
         bmpPolar = 0
         Dim UseReverseBmp As Byte = 1
 
@@ -421,11 +421,11 @@ Error_Renamed:
             DataType = data(29) * 256 + data(28) 'DataTypeは１以外選択不可
 
             If DataType <> 1 Then
-                GoTo Error_Renamed
+                GoTo ReadError
             End If
 
             If Not bmpDataFits(data, resX, resY) Then
-                GoTo Error_Renamed
+                GoTo ReadError
             End If
 
             xsize = resX
@@ -444,7 +444,7 @@ Error_Renamed:
                 For y = 0 To resY - 1
                     ' Bytes per file row are rounded up: 100 dots give 13.
                     For x = 0 To (((resX - 1) \ 8) + 1) - 1
-                        bmpByte = data((resY - 1 - y) * Int((resX + 31) / 32) * 4 + Int(x / 4) * 4 + (x Mod 4) + 62)
+                        bmpByte = data((resY - 1 - y) * Int((resX + 31) / 32) * 4 + Int(x / 4) * 4 + (x Mod 4) + PAT_OFFSET)
                         '資料によればbmpは下から上に書く、また横方向は4バイトのワードになっている問題がある
                         F = &H80
                         For F2 = 0 To 7
@@ -497,7 +497,7 @@ Error_Renamed:
         readBmpFileXY = True
         Exit Function
 
-Error_Renamed:
+ReadError:
         readBmpFileXY = False
     End Function
 
@@ -521,7 +521,7 @@ Error_Renamed:
         Dim Address As Integer
         Dim resX, resY As Integer
 
-        On Error GoTo Error_Renamed
+        On Error GoTo ReadError
         bmpPolar = 0
         Dim UseReverseBmp As Byte = 1
 
@@ -565,7 +565,7 @@ Error_Renamed:
                 ReDim b8byte((((resX - 1) \ 8) + 1) * 8 - 1, (resY - 1))
                 For y = 0 To resY - 1
                     For x = 0 To (((resX - 1) \ 8) + 1) - 1
-                        bmpByte = data((resY - 1 - y) * Int((resX + 31) / 32) * 4 + Int(x / 4) * 4 + (x Mod 4) + 62)
+                        bmpByte = data((resY - 1 - y) * Int((resX + 31) / 32) * 4 + Int(x / 4) * 4 + (x Mod 4) + PAT_OFFSET)
                         F = &H80
                         For F2 = 0 To 7
                             If (bmpByte And F) = 0 Then
@@ -640,7 +640,7 @@ Error_Renamed:
         readBmpFileXYfit = True
         Exit Function
 
-Error_Renamed:
+ReadError:
         readBmpFileXYfit = False
     End Function
 
@@ -666,7 +666,7 @@ Error_Renamed:
         Dim bmpPolar As Byte
         Dim DataType As Object
         ReDim bmp2D(1600000)
-        On Error GoTo Error_Renamed
+        On Error GoTo ReadError
         bmpPolar = 0
         Dim UseReverseBmp As Byte = 1
 
@@ -688,7 +688,7 @@ Error_Renamed:
             DataType = data(29) * 256 + data(28) 'DataTypeは１以外選択不可
 
             If DataType <> 1 Then
-                GoTo Error_Renamed
+                GoTo ReadError
             End If
 
             x1 = resX
@@ -700,7 +700,7 @@ Error_Renamed:
             If (resX <> 0) And (resY <> 0) Then
                 For y = 0 To resY - 1
                     For x = 0 To (resX / 8) - 1
-                        b8byte(y * (resX / 8) + x) = data((resY - 1 - y) * Int((resX + 31) / 32) * 4 + Int(x / 4) * 4 + (x Mod 4) + 62)
+                        b8byte(y * (resX / 8) + x) = data((resY - 1 - y) * Int((resX + 31) / 32) * 4 + Int(x / 4) * 4 + (x Mod 4) + PAT_OFFSET)
                         '資料によればbmpは下から上に書く、また横方向は4バイトのワードになっている問題がある
                         F = &H80
                         For F2 = 0 To 7
@@ -817,17 +817,17 @@ Error_Renamed:
                 Next
             Else
                 MsgBox("File size 0 error!")
-                GoTo Error_Renamed
+                GoTo ReadError
             End If
         Else
             MsgBox("Not BMP File!")
-            GoTo Error_Renamed
+            GoTo ReadError
         End If
 
         readBmpFileEx = True
         Exit Function
 
-Error_Renamed:
+ReadError:
         readBmpFileEx = False
     End Function
 

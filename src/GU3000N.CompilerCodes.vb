@@ -316,8 +316,8 @@ Partial Friend Class GU3000N
             If ix <= 0 Then Exit Do
             part12 = Mid(mcode, ix + 9, 3)
             ' This is the same fold for a variable-to-constant compare. The two-byte constant
-            ' pushes the target field to character offset 18, which is X_DOT_OFFSET.
-            If (part12 = "3D " Or part12 = "21 " Or part12 = "3C " Or part12 = "3E " Or part12 = "28 " Or part12 = "29 ") And Mid(mcode, ix + X_DOT_OFFSET, 12) = "04 00 4A 50 " Then
+            ' pushes the target field to character offset 18.
+            If (part12 = "3D " Or part12 = "21 " Or part12 = "3C " Or part12 = "3E " Or part12 = "28 " Or part12 = "29 ") And Mid(mcode, ix + 18, 12) = "04 00 4A 50 " Then
                 part24 = Mid(mcode, ix + 6, 3)
                 part04x = Mid(mcode, ix + 12, 6)
                 '  02 00 43 23  07 00 05 00 4C 23  CJMP CALL ADD

@@ -296,7 +296,7 @@ Partial Friend Class GU3000N
         d(0) = &H1F
         d(1) = &H28
         d(2) = &H65
-        d(3) = X_DOT_OFFSET
+        d(3) = 18
         d(4) = number
         d(5) = dataLength Mod 256
         d(6) = dataLength \ 256
