@@ -7,7 +7,7 @@ Partial Friend Class GU3000N
         ' Ten header bytes are followed by dataLength image bytes, and BmpData must hold at least
         ' that many.
         Dim outData(9 + dataLength) As Byte
-        Dim i As Object
+        Dim i As Integer
         outData(0) = &H1F
         outData(1) = &H28
         outData(2) = &H65
@@ -142,7 +142,7 @@ Partial Friend Class GU3000N
         Dim Address As Integer
 
         Dim bmpPolar As Byte
-        Dim DataType As Object
+        Dim DataType As Integer
 
         ' This runs before On Error is set, so an error here reaches the caller.
         Array.Clear(bmph, 0, bmph.Length) 'バッファクリア
@@ -333,7 +333,7 @@ ReadError:
     Public Function checkBmpFile(ByRef Bmpfile As String, ByRef xsize As Integer, ByRef ysize As Integer) As Boolean
         ' xsize and ysize are written before the checks, so they hold the header values even when
         ' this returns False.
-        Dim DataType As Object
+        Dim DataType As Integer
         On Error GoTo ReadError
         Bmpfile = LCase(Bmpfile)
 
@@ -397,7 +397,7 @@ ReadError:
         Dim resX, resY As Integer
 
         Dim Address As Integer
-        Dim DataType As Object
+        Dim DataType As Integer
 
         On Error GoTo ReadError
         bmpPolar = 0
@@ -513,7 +513,7 @@ ReadError:
         Dim b512byte(512, 512) As Byte
         Dim bmpByte As Byte
         Dim WinBmpBit As Byte
-        Dim DataType As Object
+        Dim DataType As Integer
         Dim i, j As Integer
         Dim x, y As Integer
         Dim F2 As Integer
@@ -664,7 +664,7 @@ ReadError:
         Dim Address As Integer
 
         Dim bmpPolar As Byte
-        Dim DataType As Object
+        Dim DataType As Integer
         ReDim bmp2D(1600000)
         On Error GoTo ReadError
         bmpPolar = 0

@@ -151,7 +151,7 @@ Partial Friend Class GU3000N
     End Sub
 
     Private Sub code_print(ByRef data() As Byte, ByRef datasuu As Short)
-        Dim ix As Object
+        Dim ix As Integer
         mcode = mcode & "50 23 "
         ' The byte count goes out low byte first: 300 gives 2C 01. A count of 0 writes only the
         ' header and 00 00, with no data bytes.
@@ -162,7 +162,7 @@ Partial Friend Class GU3000N
         Next
     End Sub
     Private Sub code_printh(ByRef data() As Byte, ByRef datasuu As Short)
-        Dim ix As Object
+        Dim ix As Integer
         mcode = mcode & "50 52 "
         mcode = mcode & Right("00" & UCase(Hex(datasuu Mod &H100)), 2) & " "
         mcode = mcode & Right("00" & UCase(Hex(datasuu \ &H100)), 2) & " "

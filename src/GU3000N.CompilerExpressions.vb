@@ -159,8 +159,8 @@ Partial Friend Class GU3000N
     ''' </summary>
     Private Sub torpolish(ByRef sounyu As String)
         Dim sounyu2 As String = ""
-        Dim supic As Object
-        Dim sp() As String, sprey As Object
+        Dim supic As Integer
+        Dim sp() As String, sprey As Integer
         Dim supiy As String
         Dim supisuu As Short
         List1P = 0 : List2P = 0
@@ -229,8 +229,8 @@ Partial Friend Class GU3000N
     ''' 10 becomes "0A ".
     ''' </summary>
     Private Sub code_(ByRef data() As Byte, ByRef datasuu As Short)
-        Dim supisuu As Object
-        For supisuu = 0 To CShort(datasuu) - 1
+        Dim supisuu As Integer
+        For supisuu = 0 To datasuu - 1
             mcode = mcode & Right("00" & UCase(Hex(data(supisuu))), 2) & " "
         Next
     End Sub

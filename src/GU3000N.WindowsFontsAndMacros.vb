@@ -27,7 +27,7 @@ Partial Friend Class GU3000N
         Return True
     End Function
     Public Sub printBmpFrombufOut(ByRef FromAddress As Integer, ByRef bmpFrombufAddress As Integer, ByRef size As Integer)
-        Dim i As Object
+        Dim i As Integer
         Dim d() As Byte
         ReDim d(9 + size)
         d(0) = &H1F
@@ -117,9 +117,9 @@ Partial Friend Class GU3000N
         ifOut(d)
     End Sub
     Public Sub downloadDefine1(ByRef size As Integer, ByRef code As Integer, ByRef dWidth As Integer, ByRef dHeight As Integer, ByRef ddata() As Byte)
-        Dim i As Object
-        Dim j As Object
-        Dim h As Object
+        Dim i As Integer
+        Dim j As Integer
+        Dim h As Integer
         Dim d() As Byte
         ReDim d(5 + dWidth * (dHeight \ 8))
         h = dHeight \ 8
@@ -145,7 +145,7 @@ Partial Friend Class GU3000N
         ifOut(d)
     End Sub
     Public Sub downloadDefine2(ByRef hCode As Integer, ByRef lcode As Integer, ByRef ddata() As Byte)
-        Dim i As Object
+        Dim i As Integer
         Dim d(37) As Byte
         d(0) = &H1F
         d(1) = &H28
@@ -190,7 +190,7 @@ Partial Friend Class GU3000N
         ifOut(d)
     End Sub
     Public Sub userFontDefine(ByRef table As Integer, ByVal s As Integer, ByRef ddata() As Byte)
-        Dim i As Object
+        Dim i As Integer
         Dim d() As Byte
         Select Case table
             Case 1
@@ -275,7 +275,7 @@ Partial Friend Class GU3000N
 
 #Region "add"
     Public Sub fromRamMacroDefine(ByRef macroData() As Byte, ByRef dataLength As Integer)
-        Dim i As Object
+        Dim i As Integer
         Dim d() As Byte
         ReDim d(3 + dataLength)
         d(0) = &H1F
@@ -290,7 +290,7 @@ Partial Friend Class GU3000N
 
 #Region "macro"
     Public Sub fromMacroDefine(ByRef number As Integer, ByRef stepTimer As Integer, ByRef loopTimer As Integer, ByRef macroData() As Byte, ByRef dataLength As Integer)
-        Dim i As Object
+        Dim i As Integer
         Dim d() As Byte
         ReDim d(8 + dataLength)
         d(0) = &H1F

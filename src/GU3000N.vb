@@ -327,7 +327,7 @@ Partial Friend Class GU3000N
                         BufP = BufP + UBound(data) + 1
                 End Select
             Else
-                Dim frameData() As Object
+                Dim frameData() As Byte
                 Dim frame As Byte()
                 Dim frameLen As Integer
                 Dim start As Integer
@@ -625,7 +625,7 @@ Partial Friend Class GU3000N
         If codeTable <= 5 Then
             buf(2) = CByte(codeTable)
         ElseIf codeTable = 255 Then
-            buf(2) = CByte(255)
+            buf(2) = 255
         Else
             buf(2) = CByte(10 + codeTable)
         End If
@@ -918,25 +918,25 @@ Partial Friend Class GU3000N
         ' bitmap is followed by zero bytes.
         dataLength = 8 + moduleDotX * (moduleDotY \ 8)
         Dim buf(dataLength) As Byte
-        Dim sendPage
+        Dim sendPage As Integer
 
         ' Each column is sent as whole 8-dot pages, so a height that is not a multiple of 8 is cut
         ' down. For example, 60 becomes 7 pages.
         sendPage = bmpHeight \ 8
 
-        buf(0) = CByte(&H1F)
-        buf(1) = CByte(&H28)
-        buf(2) = CByte(&H66)
-        buf(3) = CByte(&H11)
+        buf(0) = &H1F
+        buf(1) = &H28
+        buf(2) = &H66
+        buf(3) = &H11
         buf(4) = CByte(bmpWidth Mod 256)
         buf(5) = CByte(bmpWidth \ 256)
         buf(6) = CByte(sendPage Mod 256)
         buf(7) = CByte(sendPage \ 256)
-        buf(8) = CByte(&H1)
+        buf(8) = &H1
 
 
-        For wcount As Object = 0 To bmpWidth - 1
-            For pcount As Object = 0 To sendPage - 1
+        For wcount As Integer = 0 To bmpWidth - 1
+            For pcount As Integer = 0 To sendPage - 1
                 ' Bitmap data is column-major, with sendPage bytes per column. bmpWidth * sendPage
                 ' must not exceed the screen's byte count.
                 buf(9 + wcount * sendPage + pcount) = BmpData(wcount * sendPage + pcount)
@@ -957,10 +957,10 @@ Partial Friend Class GU3000N
         totaldata = 9 + moduleDotX * (moduleDotY \ 8)
         Dim buf(totaldata) As Byte
 
-        buf(0) = CByte(&H1F)
-        buf(1) = CByte(&H28)
-        buf(2) = CByte(&H66)
-        buf(3) = CByte(&H1)
+        buf(0) = &H1F
+        buf(1) = &H28
+        buf(2) = &H66
+        buf(3) = &H1
         ' The address is 24-bit little-endian. For example, 70000 is sent as 112, 17, 1.
         buf(4) = CByte(address Mod 256)
         buf(5) = CByte((address Mod 65536) \ 256)
@@ -968,9 +968,9 @@ Partial Friend Class GU3000N
         ' dataLength is 16-bit little-endian, from 0 to 65535.
         buf(7) = CByte(dataLength Mod 256)
         buf(8) = CByte(dataLength \ 256)
-        buf(9) = CByte(&H0)
+        buf(9) = &H0
 
-        For wcount As Object = 0 To dataLength - 1
+        For wcount As Integer = 0 To dataLength - 1
             buf(10 + wcount) = BmpData(wcount)
         Next
 
