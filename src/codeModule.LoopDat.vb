@@ -12,7 +12,7 @@ Partial Module codeModule
         ReDim output(10000000)
         Dim total As Long
         Dim data As Byte
-        Dim short1 As Integer
+        Dim waitValue As Integer
         total = 0
 
         data = 0
@@ -51,16 +51,16 @@ Partial Module codeModule
 
         ' The value goes out as a high and a low byte. For 100 that is 100 \ 256 = 0 and 100 Mod
         ' 256 = 100.
-        short1 = 100
+        waitValue = 100
 
         data = 1
         output(total) = data
         total = total + 1
 
-        data = (short1 \ 256)
+        data = (waitValue \ 256)
         output(total) = data
         total = total + 1
-        data = (short1 Mod 256)
+        data = (waitValue Mod 256)
         output(total) = data
         total = total + 1
 
@@ -127,23 +127,23 @@ Partial Module codeModule
     Function pafDecode(ByVal cell() As String) As Boolean
         Dim data() As Byte
         Dim cou As Integer
-        Dim hour As Integer
-        Dim str As String = cell(0)
-        Dim add As Integer
-        Dim short1 As Integer
-        Dim moment() As String
+        Dim suffixD As Integer
+        Dim command As String = cell(0)
+        Dim waitUnits As Integer
+        Dim block As Integer
+        Dim colRow() As String
 
         ' A trailing D is removed from the name and lowers the mode byte by one, e.g. &H81 becomes
         ' &H80 and &H91 becomes &H90.
-        If Right(str, 1) = "D" Then
-            hour = 1
-            str = Left(str, Len(str) - 1)
+        If Right(command, 1) = "D" Then
+            suffixD = 1
+            command = Left(command, Len(command) - 1)
         Else
-            hour = 0
+            suffixD = 0
         End If
 
 
-        Select Case str
+        Select Case command
             Case "Page"
                 For cou = 0 To icfPanel.danNum - 1
                     If icfPanel.linef(cou) = False Then
@@ -151,7 +151,7 @@ Partial Module codeModule
                         ReDim data(5)
                         data(0) = &H1F
                         data(1) = &H4C
-                        data(2) = CByte(&H81 - hour)
+                        data(2) = CByte(&H81 - suffixD)
                         ' Colour inputs must be 0 to 15. Multiplying by 16 puts them in the high
                         ' nibble: 15 gives 240, while 16 gives 256 and the Byte conversion throws.
                         ' The order matches PageColor: cell(4) where it puts blue, cell(3) green,
@@ -169,7 +169,7 @@ Partial Module codeModule
                     ReDim data(5)
                     data(0) = &H1F
                     data(1) = &H4C
-                    data(2) = CByte(&H81 - hour)
+                    data(2) = CByte(&H81 - suffixD)
                     data(3) = Val(cell(4)) * &H10&
                     data(4) = Val(cell(3)) * &H10&
                     data(5) = Val(cell(2)) * &H10&
@@ -184,7 +184,7 @@ Partial Module codeModule
                         data(1) = &H4C
                         ' data(3) is the number of column entries that follow. Each entry is a
                         ' column byte and three colour bytes.
-                        data(2) = CByte(&H91 - hour)
+                        data(2) = CByte(&H91 - suffixD)
                         data(3) = 1
                         data(4) = Val(cell(1))  ' printCol
                         data(5) = Val(cell(4)) * &H10&
@@ -194,20 +194,20 @@ Partial Module codeModule
                     End If
                 Next
             Case "Pos"
-                ' cell(1) holds "col,row", e.g. "12,3". Without a comma moment(1) does not exist
+                ' cell(1) holds "col,row", e.g. "12,3". Without a comma colRow(1) does not exist
                 ' and the indexing throws.
-                moment = Split(cell(1), ",")
+                colRow = Split(cell(1), ",")
 
-                GU.moduleAdd = Val(moment(1))
+                GU.moduleAdd = Val(colRow(1))
                 If GU.moduleAdd >= 0 AndAlso GU.moduleAdd <= icfPanel.danNum - 1 AndAlso icfPanel.linef(GU.moduleAdd) = False Then
 
 
                     ReDim data(7)
                     data(0) = &H1F
                     data(1) = &H4C
-                    data(2) = CByte(&H91 - hour)
+                    data(2) = CByte(&H91 - suffixD)
                     data(3) = 1
-                    data(4) = Val(moment(0))  ' printCol
+                    data(4) = Val(colRow(0))  ' printCol
                     data(5) = Val(cell(4)) * &H10&
                     data(6) = Val(cell(3)) * &H10&
                     data(7) = Val(cell(2)) * &H10&
@@ -222,7 +222,7 @@ Partial Module codeModule
                         ReDim data(23)
                         data(0) = &H1F
                         data(1) = &H4C
-                        data(2) = CByte(&H91 - hour)
+                        data(2) = CByte(&H91 - suffixD)
                         data(3) = 5
                         ' cell(1) selects a block of five columns, e.g. 3 covers columns 15 to 19.
                         ' It must be at most 50 so that cell(1) * 5 + 4 still fits in a byte.
@@ -251,34 +251,34 @@ Partial Module codeModule
                 Next
             Case "BPos"
                 ' Uses the same "col,row" form as Pos, with the column counted in blocks of five.
-                moment = Split(cell(1), ",")
+                colRow = Split(cell(1), ",")
 
-                GU.moduleAdd = Val(moment(1))
+                GU.moduleAdd = Val(colRow(1))
                 If GU.moduleAdd >= 0 AndAlso GU.moduleAdd <= icfPanel.danNum - 1 AndAlso icfPanel.linef(GU.moduleAdd) = False Then
 
 
                     ReDim data(23)
                     data(0) = &H1F
                     data(1) = &H4C
-                    data(2) = CByte(&H91 - hour)
+                    data(2) = CByte(&H91 - suffixD)
                     data(3) = 5
-                    data(4) = Val(moment(0)) * 5  ' printCol
+                    data(4) = Val(colRow(0)) * 5  ' printCol
                     data(5) = Val(cell(4)) * &H10
                     data(6) = Val(cell(3)) * &H10
                     data(7) = Val(cell(2)) * &H10
-                    data(8) = Val(moment(0)) * 5 + 1  ' printCol
+                    data(8) = Val(colRow(0)) * 5 + 1  ' printCol
                     data(9) = Val(cell(4)) * &H10
                     data(10) = Val(cell(3)) * &H10
                     data(11) = Val(cell(2)) * &H10
-                    data(12) = Val(moment(0)) * 5 + 2  ' printCol
+                    data(12) = Val(colRow(0)) * 5 + 2  ' printCol
                     data(13) = Val(cell(4)) * &H10
                     data(14) = Val(cell(3)) * &H10
                     data(15) = Val(cell(2)) * &H10
-                    data(16) = Val(moment(0)) * 5 + 3  ' printCol
+                    data(16) = Val(colRow(0)) * 5 + 3  ' printCol
                     data(17) = Val(cell(4)) * &H10
                     data(18) = Val(cell(3)) * &H10
                     data(19) = Val(cell(2)) * &H10
-                    data(20) = Val(moment(0)) * 5 + 4  ' printCol
+                    data(20) = Val(colRow(0)) * 5 + 4  ' printCol
                     data(21) = Val(cell(4)) * &H10
                     data(22) = Val(cell(3)) * &H10
                     data(23) = Val(cell(2)) * &H10
@@ -312,16 +312,16 @@ Partial Module codeModule
                 ' cell(5) is in milliseconds and is turned into 14 ms units by integer division,
                 ' e.g. 100 gives 7. A value from 1 to 13 passes the zero check but becomes 0
                 ' units.
-                add = Val(cell(5))
-                If add <> 0 Then
-                    add = add \ 14
+                waitUnits = Val(cell(5))
+                If waitUnits <> 0 Then
+                    waitUnits = waitUnits \ 14
                     For cou = 0 To icfPanel.danNum - 1
                         GU.moduleAdd = cou
                         If icfPanel.linef(GU.moduleAdd) = False Then
 
                             ' One wait byte holds at most 255, so longer waits go out as several
                             ' commands.
-                            For short1 = 1 To add \ 255
+                            For block = 1 To waitUnits \ 255
                                 ReDim data(4)
                                 data(0) = &H1F
                                 data(1) = &H28
@@ -335,7 +335,7 @@ Partial Module codeModule
                             data(1) = &H28
                             data(2) = &H61
                             data(3) = &H2
-                            data(4) = add Mod 255
+                            data(4) = waitUnits Mod 255
                             GU.ifOut(data)
                         End If
 
