@@ -28,10 +28,9 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub New()
         Dim ci = My.Application.Culture.Name
-        Dim cistr = My.Settings.Culture
         ' The setting "System" keeps the application's own culture. Any other value is used as a
         ' culture name, and ChangeUICulture throws on a name it does not recognise.
-        If cistr = "System" Then
+        If My.Settings.Culture = "System" Then
             ci = My.Application.Culture.Name
         Else
             ci = My.Settings.Culture

@@ -168,7 +168,7 @@ Partial Friend Class GU3000N
         Dim FileLen As Integer = imgfile.Length                '読み込むファイルの長さパラメータ設定
         Dim data As Byte() = New Byte(FileLen - 1) {} 'バイトデータ作成
 
-        Dim bytesRead = imgfile.Read(data, 0, imgfile.Length)  '読み込み
+        imgfile.Read(data, 0, imgfile.Length)  '読み込み
         imgfile.Close()
 
         ' Width and height are 32-bit fields at offsets 18 and 22. Only their low two bytes are
@@ -347,7 +347,7 @@ ReadError:
         Dim FileLen As Integer = imgfile.Length                '読み込むファイルの長さパラメータ設定
         Dim data As Byte() = New Byte(FileLen - 1) {} 'バイトデータ作成
 
-        Dim bytesRead = imgfile.Read(data, 0, imgfile.Length)  '読み込み
+        imgfile.Read(data, 0, imgfile.Length)  '読み込み
         imgfile.Close()
 
 
@@ -412,7 +412,7 @@ ReadError:
             Dim FileLen As Integer = imgfile.Length                '読み込むファイルの長さパラメータ設定
             Dim data As Byte() = New Byte(FileLen - 1) {} 'バイトデータ作成
 
-            Dim bytesRead = imgfile.Read(data, 0, imgfile.Length)  '読み込み
+            imgfile.Read(data, 0, imgfile.Length)  '読み込み
             imgfile.Close()
 
             resX = data(19) * 256 + data(X_DOT_OFFSET)      'X(横)ドット数
@@ -534,7 +534,7 @@ ReadError:
             Dim FileLen As Integer = imgfile.Length                '読み込むファイルの長さパラメータ設定
             Dim data As Byte() = New Byte(FileLen - 1) {} 'バイトデータ作成
 
-            Dim bytesRead = imgfile.Read(data, 0, imgfile.Length)  '読み込み
+            imgfile.Read(data, 0, imgfile.Length)  '読み込み
             imgfile.Close()
 
             resX = data(19) * 256 + data(X_DOT_OFFSET)      'X(横)ドット数
@@ -679,7 +679,7 @@ ReadError:
             Dim FileLen As Integer = imgfile.Length                '読み込むファイルの長さパラメータ設定
             Dim data As Byte() = New Byte(FileLen - 1) {} 'バイトデータ作成
 
-            Dim bytesRead = imgfile.Read(data, 0, imgfile.Length)  '読み込み
+            imgfile.Read(data, 0, imgfile.Length)  '読み込み
             imgfile.Close()
 
             resX = data(19) * 256 + data(X_DOT_OFFSET)      'X(横)ドット数

@@ -142,14 +142,12 @@ Partial Friend Class GU3000N
         '//--------------------------------------------
         serialPort.PortName = commPort    ' // 通信ポート
         Dim dSettings() As String
-        Dim ibuf As String
 
 
         ' commSettings is read as "baud,parity,databits,stopbits", for example "38400,n,8,1". It
         ' needs at least four fields. An unknown parity letter leaves the previous parity in
         ' place.
-        ibuf = LCase(commSettings)
-        dSettings = ibuf.Split(",")
+        dSettings = LCase(commSettings).Split(",")
         serialPort.BaudRate = dSettings(0)
         Select Case dSettings(1)
             Case "n"
