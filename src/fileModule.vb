@@ -129,14 +129,8 @@ Module fileModule
         Select Case icfData.version
             Case "v1.0"
                 icfPanel.danNum = icfData.dannum
-                Dim pcursor As Integer = 0,stepcursor As Integer = 0
                 For i As Integer = 0 To icfData.dannum -1
                     icfPanel.linef(i) = icfData.linef(i)
-                    If Not icfData.linef(i) Then
-                        pcursor +=1
-                    Else
-                        stepcursor += 1
-                    End If
                 Next
                 icfPanel.pageNum = icfData.pagenum
                 For p As Integer = 0 To icfData.pagenum -1
@@ -188,14 +182,8 @@ Module fileModule
                 Next
             Case "v2.0"
                 icfPanel.danNum = icfData.dannum
-                Dim pcursor As Integer = 0,stepcursor As Integer = 0
                 For i As Integer = 0 To icfData.dannum -1
                     icfPanel.linef(i) = icfData.linef(i)
-                    If Not icfData.linef(i) Then
-                        pcursor +=1
-                    Else
-                        stepcursor += 1
-                    End If
                 Next
                 icfPanel.pageNum = icfData.pagenum
                 For p As Integer = 0 To icfData.pagenum -1
