@@ -413,16 +413,16 @@ Partial Friend Class GU3000N
     End Function
     Public Function IfIn(ByRef data() As Byte, ByRef timeOutSec As Integer) As Boolean
         Dim buf(255) As Byte
-        Dim fin As Integer
-        Dim retp As Integer
+        Dim wanted As Integer
+        Dim received As Integer
         Dim got As Integer
-        Dim Addresp As IPEndPoint
-        Dim udpres() As Byte
+        Dim sender As IPEndPoint
+        Dim datagram() As Byte
 
-        retp = 0
+        received = 0
         ' The byte count to wait for comes from the caller's array length. For COM and TCP it must
         ' not exceed 256, the size of buf.
-        fin = data.Length
+        wanted = data.Length
 
         ' 受信
         Try
@@ -431,8 +431,8 @@ Partial Friend Class GU3000N
                     serialPort.ReadTimeout = timeOutSec * 1000
                     ' データ受信を待つ
                     Do
-                        retp = serialPort.Read(buf, retp, buf.Length - retp) + retp
-                        If retp >= fin Then
+                        received = serialPort.Read(buf, received, buf.Length - received) + received
+                        If received >= wanted Then
                             ' Because data is passed ByRef, the caller's array is replaced by the
                             ' receive buffer.
                             data = buf
@@ -443,11 +443,11 @@ Partial Friend Class GU3000N
                     ' TCP always waits 3 seconds; COM and UDP wait timeOutSec.
                     objTcpClient.ReceiveTimeout = 3000
                     Do
-                        got = objNetStream.Read(buf, retp, buf.Length - retp)
+                        got = objNetStream.Read(buf, received, buf.Length - received)
                         ' A closed connection reads 0 bytes and brings no more.
                         If got = 0 Then Exit Do
-                        retp = got + retp
-                        If retp >= fin Then
+                        received = got + received
+                        If received >= wanted Then
                             data = buf
                             Return True
                         End If
@@ -455,17 +455,17 @@ Partial Friend Class GU3000N
                 Case "UDP"
                     objUdpClient.Client.ReceiveTimeout = timeOutSec * 1000
                     Do
-                        Addresp = Nothing
-                        udpres = objUdpClient.Receive(Addresp)
+                        sender = Nothing
+                        datagram = objUdpClient.Receive(sender)
                         ' Grows buf to hold exactly the bytes received so far, so datagrams of any
                         ' size are kept.
-                        ReDim Preserve buf(udpres.Length - 1 + retp)
-                        For i As Integer = 0 To udpres.Length - 1
-                            buf(retp + i) = udpres(i)
+                        ReDim Preserve buf(datagram.Length - 1 + received)
+                        For i As Integer = 0 To datagram.Length - 1
+                            buf(received + i) = datagram(i)
                         Next
-                        retp = udpres.Length + retp
+                        received = datagram.Length + received
                         '読み込み上限に達した場合は中断
-                        If retp >= fin Then
+                        If received >= wanted Then
                             data = buf
                             Return True
                         End If

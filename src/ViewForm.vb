@@ -32,16 +32,16 @@ Public Class ViewForm
         Me.Controls.Add(Me.mesBrowser6) : Me.mesBrowser6.Name = "mesBrowser6"
         Me.Controls.Add(Me.mesBrowser7) : Me.mesBrowser7.Name = "mesBrowser7"
 
-        Dim ysin As Double = 0.2    ' 行間隔
+        Dim rowGap As Double = 0.2    ' 行間隔
         Dim browserZoom As Double
         ' Fit by height first: danNum rows plus danNum-1 gaps of 0.2 row each. For example,
         ' moduleDotY 32 and danNum 3 give 96 + 12.8 = 108.8 dots, so a height of 634 gives a zoom
         ' of about 5.83. If that makes a row wider than the form, fit by width instead.
-        If Me.Height / (GU.moduleDotY * icfPanel.danNum + GU.moduleDotY * ysin * (icfPanel.danNum - 1)) _
+        If Me.Height / (GU.moduleDotY * icfPanel.danNum + GU.moduleDotY * rowGap * (icfPanel.danNum - 1)) _
                 * GU.moduleDotX > Me.Width Then
             browserZoom = Me.Width / GU.moduleDotX
         Else
-            browserZoom = Me.Height / (GU.moduleDotY * icfPanel.danNum + GU.moduleDotY * ysin * (icfPanel.danNum - 1))
+            browserZoom = Me.Height / (GU.moduleDotY * icfPanel.danNum + GU.moduleDotY * rowGap * (icfPanel.danNum - 1))
         End If
 
         ' Bounds must be set before browserStartSync, because drawBmp and drawText size their
@@ -53,7 +53,7 @@ Public Class ViewForm
             If da <= icfPanel.danNum - 1 Then
                 Me.Controls("mesBrowser" + da.ToString()).SetBounds( _
                     ((Me.Width - browserZoom * GU.moduleDotX) / 2), _
-                    browserZoom * (GU.moduleDotY * (1 + ysin)) * da, _
+                    browserZoom * (GU.moduleDotY * (1 + rowGap)) * da, _
                     browserZoom * GU.moduleDotX, _
                     browserZoom * GU.moduleDotY)
                 DirectCast(Me.Controls("mesBrowser" + da.ToString()), ExWebBrowser).Navigate(homeDir & "\dummy.htm")
