@@ -1616,27 +1616,27 @@ Partial Module codeModule
         ' in actConvert.
         For i = 0 To actNum - 1
             GU.addSourceCr("RGB" & i & ":")
-            Dim tmp() As String = Split(actMacro(i), vbCrLf)
-            Dim tmp1() As String = Split(actionLine(i), " ")
+            Dim macroLines() As String = Split(actMacro(i), vbCrLf)
+            Dim actionTokens() As String = Split(actionLine(i), " ")
 
             Dim bitmapFile As Boolean = False
-            If LCase(Left(tmp1(0), 4)) = "wait" Then
+            If LCase(Left(actionTokens(0), 4)) = "wait" Then
                 ' CLng raises an error if the second token is not numeric.
-                If CLng(tmp1(1)) \ 16 = 1 Then
+                If CLng(actionTokens(1)) \ 16 = 1 Then
                     bitmapFile = True
                 End If
             End If
-            For j As Integer = 0 To UBound(tmp)
+            For j As Integer = 0 To UBound(macroLines)
                 ' For a wait macro whose second token \ 16 is 1 (16 through 31), the RGBEND label
                 ' goes before the last eight Data lines. The colour loop wraps at RGBEND and never
                 ' reaches those lines. Fadeout sets mp to rgbendAdd, and ColorFade reads from
                 ' there for its eight passes. With 20 lines (UBound 19) the label goes before
                 ' index 12. A macro with fewer than eight lines gets no RGBEND label at all.
-                If bitmapFile AndAlso j = UBound(tmp) - 7 Then
+                If bitmapFile AndAlso j = UBound(macroLines) - 7 Then
                     GU.addSourceCr("RGBEND" & i & ":")
                 End If
 
-                GU.addSourceCr("Data " & tmp(j))
+                GU.addSourceCr("Data " & macroLines(j))
             Next
             ' Without the fade-out tail, the whole macro is the colour table and RGBEND follows
             ' its last line.
@@ -1679,7 +1679,7 @@ Partial Module codeModule
             ' match, so each bank is written once.
             If 0 < GU.bmpFrombufP And GU.bmpFrombufP <= 65536 Then
                 Form1.Statusmes.Text = "FROM1登録中"
-                GU.printBmpFrombufOut(65536, 0, GU.bmpFrombufP - 0)
+                GU.printBmpFrombufOut(65536, 0, GU.bmpFrombufP)
             End If
             If 65536 < GU.bmpFrombufP And GU.bmpFrombufP <= 131072 Then
                 Form1.Statusmes.Text = "FROM1登録中"
