@@ -33,12 +33,11 @@ Public Class CommSettingForm
             ipAddressTextBox.Text = My.Settings.ipAddress
             tcpPortTextBox.Text = My.Settings.tcpPort
             '前回の選択を復元する
-            Dim tmpMode As String = My.Settings.commMode
             ' Any other stored value leaves both options unchecked, and OK then keeps the stored
             ' mode.
-            If tmpMode = "COM" Then
+            If My.Settings.commMode = "COM" Then
                 ComOption.Checked = True
-            ElseIf tmpMode = "TCP" Then
+            ElseIf My.Settings.commMode = "TCP" Then
                 TcpOption.Checked = True
             End If
 
@@ -122,10 +121,9 @@ Public Class CommSettingForm
 
                 'データロード
                 If My.Settings.commList <> "" Then
-                    Dim tmp As String = My.Settings.commList
                     ' Rows are separated by CRLF and fields by ";", in column order: name,
                     ' direction, I/F, address or COM port, TCP port or setting, then G1 to G10.
-                    Dim lines() As String = Split(tmp, vbCrLf)
+                    Dim lines() As String = Split(My.Settings.commList, vbCrLf)
                     For r = 0 To UBound(lines)
                         Dim fields() As String = Split(lines(r), ";")
                         ' Pads a short line to 15 fields, or cuts a long one, so every cell index
@@ -348,11 +346,11 @@ Public Class CommSettingForm
                 ' The fixed file name is what DragEnter and DragDrop check, and each export
                 ' overwrites the previous file. StreamWriter writes UTF-8, matching the reader in
                 ' commList_DragDrop.
-                Dim tmp As String = tmpDir & "\zalteVanCommList.itl"
-                Dim sw As IO.StreamWriter = New IO.StreamWriter(tmp)
+                Dim exportFile As String = tmpDir & "\zalteVanCommList.itl"
+                Dim sw As IO.StreamWriter = New IO.StreamWriter(exportFile)
                 sw.Write(csvLine)
                 sw.Close()
-                data.SetData(DataFormats.FileDrop, New String() {tmp})
+                data.SetData(DataFormats.FileDrop, New String() {exportFile})
                 DoDragDrop(data, DragDropEffects.Copy)
             End If
         End If
@@ -395,23 +393,21 @@ Public Class CommSettingForm
             csvLine = String.Join(vbCrLf, lines.Where(Function(x) x IsNot Nothing))
 
             Dim data As DataObject = New DataObject
-            Dim tmp As String = tmpDir & "\zalteVanCommList.itl"
-            Dim sw As IO.StreamWriter = New IO.StreamWriter(tmp)
+            Dim exportFile As String = tmpDir & "\zalteVanCommList.itl"
+            Dim sw As IO.StreamWriter = New IO.StreamWriter(exportFile)
             sw.Write(csvLine)
             sw.Close()
-            data.SetData(DataFormats.FileDrop, New String() {tmp})
+            data.SetData(DataFormats.FileDrop, New String() {exportFile})
             DoDragDrop(data, DragDropEffects.Copy)
         End If
     End Sub
 
     Private Sub commList_DragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles CommList.DragEnter
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
-            Dim obj As Object = e.Data.GetData(DataFormats.FileDrop)
-            Dim fileName As String() = CType(obj, String())
-            Dim tmp As String = fileName(0)
+            Dim fileName As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
             ' Only the first dropped file is checked, and its name must match exactly, case
             ' included. Otherwise Effect stays None and the drop is refused.
-            If System.IO.Path.GetFileName(tmp) = "zalteVanCommList.itl" Then
+            If System.IO.Path.GetFileName(fileName(0)) = "zalteVanCommList.itl" Then
                 e.Effect = DragDropEffects.Copy
             End If
         End If
@@ -420,8 +416,7 @@ Public Class CommSettingForm
     Private Sub commList_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles CommList.DragDrop
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             Dim file As String
-            Dim obj As Object = e.Data.GetData(DataFormats.FileDrop)
-            Dim name As String() = CType(obj, String())
+            Dim name As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
             file = name(0)
             If System.IO.Path.GetFileName(file) = "zalteVanCommList.itl" Then
                 Dim sr As New System.IO.StreamReader(file, System.Text.Encoding.GetEncoding("UTF-8"))

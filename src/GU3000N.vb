@@ -114,19 +114,19 @@ Partial Friend Class GU3000N
     ' モジュール名取得
     '--------------------------
     Public Function getModuleName() As String
-        Dim tmp As Integer
+        Dim dots As Integer
         ' A zero from either read counts as no reply. moduleDotX is already updated if only the Y
         ' read fails. A 256x64 module gives "GU256X64".
-        tmp = readXDot()
-        If tmp = 0 Then
+        dots = readXDot()
+        If dots = 0 Then
             getModuleName = ""
         Else
-            moduleDotX = tmp
-            tmp = readYDot()
-            If tmp = 0 Then
+            moduleDotX = dots
+            dots = readYDot()
+            If dots = 0 Then
                 getModuleName = ""
             Else
-                moduleDotY = tmp
+                moduleDotY = dots
                 moduleName = "GU" & moduleDotX.ToString & "X" & moduleDotY.ToString
                 getModuleName = moduleName
             End If
