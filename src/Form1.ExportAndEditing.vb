@@ -595,7 +595,9 @@ Partial Public Class Form1
             icfPanel.page(editPage) = tmpPage.Clone
             ' The selection follows the moved page, so the same content stays selected.
             editPage = editPage - 1
-            mesTextBox.Tag = "Page," & editPage & "," & editDan
+            ' With no line selected, the box was saved when the selection was cleared, and a Tag
+            ' still naming a swapped page would write it into the other page: it is cleared.
+            If editDan = -1 Then mesTextBox.Tag = "" Else mesTextBox.Tag = "Page," & editPage & "," & editDan
             icfPanel.display()
         End If
     End Sub
@@ -608,7 +610,7 @@ Partial Public Class Form1
             icfPanel.page(editPage + 1) = icfPanel.page(editPage).Clone
             icfPanel.page(editPage) = tmpPage.Clone
             editPage = editPage + 1
-            mesTextBox.Tag = "Page," & editPage & "," & editDan
+            If editDan = -1 Then mesTextBox.Tag = "" Else mesTextBox.Tag = "Page," & editPage & "," & editDan
             icfPanel.display()
         End If
     End Sub

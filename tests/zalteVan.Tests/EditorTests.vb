@@ -40,6 +40,18 @@ Public Class EditorTests
                     Assert.Equal(1, icfPanel.pageNum)
                     Assert.Equal("two", icfPanel.page(0).message(0).text)
                     Assert.False(App.Form1.pageDecCommand.Enabled)
+                    ' With no line selected the two pages swap all the same, and the text box, whose
+                    ' Tag still names page 1, writes nothing into the page that moved there.
+                    App.Form1.pageIncCommand.PerformClick()
+                    App.Invoke(App.Form1, "ProcessDialogKey", Keys.Escape)
+                    App.Form1.pageLeftCommand.PerformClick()
+                    Assert.Equal(0, editPage)
+                    Assert.Equal("", icfPanel.page(0).message(0).text)
+                    Assert.Equal("two", icfPanel.page(1).message(0).text)
+                    App.Form1.pageRightCommand.PerformClick()
+                    Assert.Equal(1, editPage)
+                    Assert.Equal("two", icfPanel.page(0).message(0).text)
+                    Assert.Equal("", icfPanel.page(1).message(0).text)
                 End Sub)
     End Sub
 
