@@ -659,6 +659,8 @@ Partial Public Class Form1
             End If
 
             editPage = editPage + 1
+            ' With no line selected, a Tag still naming a moved page is cleared, as in the swaps.
+            If editDan = -1 Then mesTextBox.Tag = ""
             icfPanel.display()
         End If
     End Sub

@@ -52,6 +52,22 @@ Public Class EditorTests
                     Assert.Equal(1, editPage)
                     Assert.Equal("two", icfPanel.page(0).message(0).text)
                     Assert.Equal("", icfPanel.page(1).message(0).text)
+                    ' Adding a page with no line selected moves the later pages without writing the
+                    ' box into the page that moved into the slot its Tag still names.
+                    App.ClickLine(0)
+                    App.TypeText("mid")
+                    App.Form1.pageIncCommand.PerformClick()
+                    App.ClickLine(0)
+                    App.TypeText("three")
+                    App.Invoke(App.Form1, "ProcessDialogKey", Keys.Escape)
+                    App.Form1.pageMoveLeftCommand.PerformClick()
+                    App.Form1.pageMoveLeftCommand.PerformClick()
+                    App.Form1.pageIncCommand.PerformClick()
+                    Assert.Equal(4, icfPanel.pageNum)
+                    Assert.Equal("two", icfPanel.page(0).message(0).text)
+                    Assert.Equal("", icfPanel.page(1).message(0).text)
+                    Assert.Equal("mid", icfPanel.page(2).message(0).text)
+                    Assert.Equal("three", icfPanel.page(3).message(0).text)
                 End Sub)
     End Sub
 
